@@ -11,7 +11,7 @@ Module Common_Functions
 	''' Returns the licence level. With PopupStatus False, a result from the last 60 seconds is
 	''' reused. Every exit path, including errors, stores the time and level for that cache.
 	''' </summary>
-	Public Function LicenseLevel(ByRef PopupStatus As Boolean) As FENDEVEXLicense
+	Public Function LicenseLevel(Optional ByRef PopupStatus As Boolean = False) As FENDEVEXLicense
 		'Returns the ESLicense Level for this application
 		Dim sMsg As String
 		Dim cultureInfo As System.Globalization.CultureInfo
@@ -94,7 +94,7 @@ Module Common_Functions
             ' here with VIEWER and the evaluation message.
             Select Case oKey.Status(strCompanyName, sDefSerial, expirationDate, "YOUR_DEMO_KEY_SEED")
                 Case CDkey.CDStatus.CDOkay
-                    lAdminLevel = FENDEVEXLicense.FENDEVEXFull
+                    lAdminLevel = FENDEVEXLicense.FENDEVEXPro
                     GoTo ExitOK
                 Case CDkey.CDStatus.CDExpired
                     lAdminLevel = FENDEVEXLicense.FENDEVEXViewer
@@ -111,7 +111,7 @@ Module Common_Functions
             ' other status falls through to the next scheme.
             Select Case oKey.Status(strCompanyName, sSerialNumber, #12/31/2020#, "YOUR_TOCS_KEY_SEED")
                 Case CDkey.CDStatus.CDOkay
-                    lAdminLevel = FENDEVEXLicense.FENDEVEXToCs
+                    lAdminLevel = FENDEVEXLicense.FENDEVEXBasic
                     GoTo ExitOK
                 Case CDkey.CDStatus.CDExpired
                     lAdminLevel = FENDEVEXLicense.FENDEVEXViewer
@@ -121,7 +121,7 @@ Module Common_Functions
             oKey.Modulus = 686
             Select Case oKey.Status(strCompanyName, sSerialNumber, #12/31/2020#, "YOUR_SERIES_KEY_SEED")
                 Case CDkey.CDStatus.CDOkay
-                    lAdminLevel = FENDEVEXLicense.FENDEVEXSeriesAndToCs
+                    lAdminLevel = FENDEVEXLicense.FENDEVEXAdvanced
                     GoTo ExitOK
                 Case CDkey.CDStatus.CDExpired
                     lAdminLevel = FENDEVEXLicense.FENDEVEXViewer
@@ -131,7 +131,7 @@ Module Common_Functions
             oKey.Modulus = 485
             Select Case oKey.Status(strCompanyName, sSerialNumber, #12/31/2020#, "YOUR_FULL_KEY_SEED")
                 Case CDkey.CDStatus.CDOkay
-                    lAdminLevel = FENDEVEXLicense.FENDEVEXFull
+                    lAdminLevel = FENDEVEXLicense.FENDEVEXPro
                     GoTo ExitOK
                 Case CDkey.CDStatus.CDExpired
                     lAdminLevel = FENDEVEXLicense.FENDEVEXViewer
@@ -196,21 +196,21 @@ CheckitLikeBeta:
                         ' INSTALLATION_DATE only matters for the trial key.
                         Select Case oKey.Status(strCompanyName, sSerialNumber, #12/31/2020#, "YOUR_TOCS_KEY_SEED")
                             Case CDkey.CDStatus.CDOkay
-                                lAdminLevel = FENDEVEXLicense.FENDEVEXToCs
+                                lAdminLevel = FENDEVEXLicense.FENDEVEXBasic
                                 GoTo ExitOK
                         End Select
                         'Create AC1 Key
                         oKey.Modulus = 686
                         Select Case oKey.Status(strCompanyName, sSerialNumber, #12/31/2020#, "YOUR_SERIES_KEY_SEED")
                             Case CDkey.CDStatus.CDOkay
-                                lAdminLevel = FENDEVEXLicense.FENDEVEXSeriesAndToCs
+                                lAdminLevel = FENDEVEXLicense.FENDEVEXAdvanced
                                 GoTo ExitOK
                         End Select
                         'Create Test VIEWER Key
                         oKey.Modulus = 485
                         Select Case oKey.Status(strCompanyName, sSerialNumber, #12/31/2020#, "YOUR_FULL_KEY_SEED")
                             Case CDkey.CDStatus.CDOkay
-                                lAdminLevel = FENDEVEXLicense.FENDEVEXFull
+                                lAdminLevel = FENDEVEXLicense.FENDEVEXPro
                                 GoTo ExitOK
                         End Select
                         incstallationDate = System.Convert.ToDateTime(strDate, cultureInfo)
@@ -232,7 +232,7 @@ CheckitLikeBeta:
                         oKey.Modulus = 943
                         Select Case oKey.Status(strCompanyName, sSerialNumber, expirationDate, "YOUR_DEMO_KEY_SEED")
                             Case CDkey.CDStatus.CDOkay
-                                lAdminLevel = FENDEVEXLicense.FENDEVEXFull
+                                lAdminLevel = FENDEVEXLicense.FENDEVEXPro
                                 GoTo ExitOK
                             Case CDkey.CDStatus.CDExpired
                                 lAdminLevel = FENDEVEXLicense.FENDEVEXViewer

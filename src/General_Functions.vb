@@ -12,14 +12,18 @@ Module General_Functions
 	Public g_bActivateOnSingleClick As Object
 	Public g_bUseSimplifiedTOC As Boolean
 	''' <summary>
+	''' The Layouts window that DormeNiaManager and the extension act on; OnCreate sets it.
+	''' </summary>
+	Public g_pfrmTOCTab As TOCWindow
+	''' <summary>
 	''' Busy-waits for Seconds, which may be fractional, and pumps the message loop with DoEvents so
 	''' the UI keeps responding. Other event handlers can run during the wait. Always returns True.
 	''' </summary>
 	Public Function Pause(ByRef Seconds As Double) As Object
 		Pause = True
 		Dim oLength As Object = Seconds
-		Dim oStart As Object = Timer
-		Do While Timer < oStart + oLength
+		Dim oStart As Object = VB.Timer
+		Do While VB.Timer < oStart + oLength
 			System.Windows.Forms.Application.DoEvents()
 		Loop 
 		Pause = True

@@ -7,14 +7,10 @@ Imports ESRI.ArcGIS.Framework
 Imports ESRI.ArcGIS.Display
 Imports ESRI.ArcGIS.Carto
 Imports System.Collections.Generic
-Imports MLCPageLayouts
-Imports MLCSeriesLayouts
-Imports MLCBookLayouts
+Imports FENDEVEXPageLayouts
+Imports FENDEVEXSeriesLayouts
+Imports FENDEVEXBookLayouts
 
-<Guid("F5B05993-4898-461E-BD8C-DC3A3B13E47C"), _
- ComClass("F5B05993-4898-461E-BD8C-DC3A3B13E47C", "2B928374-2ED8-4843-8980-8BD02CCE0ACD", "C0917A74-02D3-4F17-BC2D-2887027FE28D"), _
- ClassInterface(ClassInterfaceType.None), _
- ProgId("DormeNia.TOCWindow")> _
 Partial Public Class TOCWindow
     Inherits System.Windows.Forms.UserControl
     Implements IDockableWindowDef
@@ -201,11 +197,11 @@ Partial Public Class TOCWindow
                 Dim pObjectCopy As IObjectCopy = New ObjectCopy
                 pCopiedLayout = pObjectCopy.Copy(pFromPageLayout)
             ElseIf GetNodeType(m_pCurrentNodeKey) = "PageLayout" Then
-                pCopiedLayout = m_MLCPageLayoutManager.Copy(m_pCurrentNodeKey)
+                pCopiedLayout = m_FENDEVEXPageLayoutManager.Copy(m_pCurrentNodeKey)
             ElseIf GetNodeType(m_pCurrentNodeKey) = "SeriesLayout" Then
-                pCopiedLayout = m_MLCSeriesLayoutManager.Copy(m_pCurrentNodeKey)
+                pCopiedLayout = m_FENDEVEXSeriesLayoutManager.Copy(m_pCurrentNodeKey)
             ElseIf GetNodeType(m_pCurrentNodeKey) = "SectionTemplate" Then
-                pCopiedLayout = m_MLCBookLayoutManager.CopyTemplate(m_pCurrentNodeKey)
+                pCopiedLayout = m_FENDEVEXBookLayoutManager.CopyTemplate(m_pCurrentNodeKey)
             Else
                 pCopiedLayout = Nothing
                 m_application.StatusBar.Message(0) = ""
@@ -217,9 +213,9 @@ Partial Public Class TOCWindow
             ' Dropping on a list's root node or on any item in it both add the copy to that
             ' list, so a layout can be copied across lists.
             If GetNodeType(m_DragDropNodeKey) = "PageLayouts" Or GetNodeType(m_DragDropNodeKey) = "PageLayout" Then
-                m_MLCPageLayoutManager.Add(pCopiedLayout, sLayoutListText)
+                m_FENDEVEXPageLayoutManager.Add(pCopiedLayout, sLayoutListText)
             ElseIf GetNodeType(m_DragDropNodeKey) = "SeriesLayouts" Or GetNodeType(m_DragDropNodeKey) = "SeriesLayout" Then
-                m_MLCSeriesLayoutManager.Add(pCopiedLayout, sLayoutListText)
+                m_FENDEVEXSeriesLayoutManager.Add(pCopiedLayout, sLayoutListText)
             ElseIf GetNodeType(m_DragDropNodeKey) = "Section" Or GetNodeType(m_DragDropNodeKey) = "SectionTemplate" Then
                 'get NodeKey of Parent Section
                 Dim SectionKey As String
@@ -228,9 +224,9 @@ Partial Public Class TOCWindow
                 If GetNodeType(m_DragDropNodeKey) = "Section" Then
                     SectionKey = m_DragDropNodeKey
                 Else 'template
-                    SectionKey = m_MLCBookLayoutManager.ParentSectionKey(m_DragDropNodeKey)
+                    SectionKey = m_FENDEVEXBookLayoutManager.ParentSectionKey(m_DragDropNodeKey)
                 End If
-                m_MLCBookLayoutManager.AddTemplate(SectionKey, pCopiedLayout, sLayoutListText)
+                m_FENDEVEXBookLayoutManager.AddTemplate(SectionKey, pCopiedLayout, sLayoutListText)
             End If
 
             RefreshTreeView()
@@ -259,9 +255,9 @@ Partial Public Class TOCWindow
                 If GetNodeType(m_DragDropNodeKey) = "Section" Then
                     sDragDropParentSectionKey = m_DragDropNodeKey
                 Else
-                    sDragDropParentSectionKey = m_MLCBookLayoutManager.ParentSectionKey(m_DragDropNodeKey)
+                    sDragDropParentSectionKey = m_FENDEVEXBookLayoutManager.ParentSectionKey(m_DragDropNodeKey)
                 End If
-                Dim sCurrentNodeParentSectionKey As String = m_MLCBookLayoutManager.ParentSectionKey(m_pCurrentNodeKey)
+                Dim sCurrentNodeParentSectionKey As String = m_FENDEVEXBookLayoutManager.ParentSectionKey(m_pCurrentNodeKey)
                 If sCurrentNodeParentSectionKey = sDragDropParentSectionKey Then
                     'ReOrder
                     bReOrder = True
@@ -289,28 +285,28 @@ Partial Public Class TOCWindow
                     ' list.
                     iCurrentNodeIndex = tvwLayouts.Nodes.Find(m_pCurrentNodeKey, True)(0).Index
                     iDropNodeIndex = tvwLayouts.Nodes.Find(m_DragDropNodeKey, True)(0).Index
-                    ' Each DownOne or UpOne call moves the item one place, so the loop runs
+                    ' Each FENDEVEX_Move_Down or FENDEVEX_Move_Up call moves the item one place, so the loop runs
                     ' once per place crossed. Example: from index 1 to index 4 makes three
-                    ' DownOne calls and leaves the item at index 4.
+                    ' FENDEVEX_Move_Down calls and leaves the item at index 4.
                     If iCurrentNodeIndex < iDropNodeIndex Then 'Move Down
                         For i = iCurrentNodeIndex To iDropNodeIndex - 1
                             If GetNodeType(m_pCurrentNodeKey) = "PageLayout" Then
-                                m_MLCPageLayoutManager.MoveLayout(m_pCurrentNodeKey, MLCPageLayoutManager.MLC_Move.DownOne)
+                                m_FENDEVEXPageLayoutManager.MoveLayout(m_pCurrentNodeKey, FENDEVEXPageLayoutManager.FENDEVEX_Move.FENDEVEX_Move_Down)
                             ElseIf GetNodeType(m_pCurrentNodeKey) = "SeriesLayout" Then
-                                m_MLCSeriesLayoutManager.MoveTemplate(m_pCurrentNodeKey, MLCSeriesLayoutManager.MLC_Move.DownOne)
+                                m_FENDEVEXSeriesLayoutManager.MoveTemplate(m_pCurrentNodeKey, FENDEVEXSeriesLayoutManager.FENDEVEX_Move.FENDEVEX_Move_Down)
                             ElseIf GetNodeType(m_pCurrentNodeKey) = "SectionTemplate" Then
-                                m_MLCBookLayoutManager.MoveTemplate(m_pCurrentNodeKey, MLCBookLayoutManager.MLC_Move.DownOne)
+                                m_FENDEVEXBookLayoutManager.MoveTemplate(m_pCurrentNodeKey, FENDEVEXBookLayoutManager.FENDEVEX_Move.FENDEVEX_Move_Down)
                             End If
                         Next
                     Else ' Move Up
-                        ' Example: from index 4 up to index 1 makes three UpOne calls.
+                        ' Example: from index 4 up to index 1 makes three FENDEVEX_Move_Up calls.
                         For i = iDropNodeIndex To iCurrentNodeIndex - 1
                             If GetNodeType(m_pCurrentNodeKey) = "PageLayout" Then
-                                m_MLCPageLayoutManager.MoveLayout(m_pCurrentNodeKey, MLCPageLayoutManager.MLC_Move.UpOne)
+                                m_FENDEVEXPageLayoutManager.MoveLayout(m_pCurrentNodeKey, FENDEVEXPageLayoutManager.FENDEVEX_Move.FENDEVEX_Move_Up)
                             ElseIf GetNodeType(m_pCurrentNodeKey) = "SeriesLayout" Then
-                                m_MLCSeriesLayoutManager.MoveTemplate(m_pCurrentNodeKey, MLCSeriesLayoutManager.MLC_Move.UpOne)
+                                m_FENDEVEXSeriesLayoutManager.MoveTemplate(m_pCurrentNodeKey, FENDEVEXSeriesLayoutManager.FENDEVEX_Move.FENDEVEX_Move_Up)
                             ElseIf GetNodeType(m_pCurrentNodeKey) = "SectionTemplate" Then
-                                m_MLCBookLayoutManager.MoveTemplate(m_pCurrentNodeKey, MLCBookLayoutManager.MLC_Move.UpOne)
+                                m_FENDEVEXBookLayoutManager.MoveTemplate(m_pCurrentNodeKey, FENDEVEXBookLayoutManager.FENDEVEX_Move.FENDEVEX_Move_Up)
                             End If
                         Next
                     End If
@@ -340,11 +336,11 @@ Partial Public Class TOCWindow
                     Dim pObjectCopy As IObjectCopy = New ObjectCopy
                     pCopiedLayout = pObjectCopy.Copy(pFromPageLayout)
                 ElseIf GetNodeType(m_pCurrentNodeKey) = "PageLayout" Then
-                    pCopiedLayout = m_MLCPageLayoutManager.Copy(m_pCurrentNodeKey)
+                    pCopiedLayout = m_FENDEVEXPageLayoutManager.Copy(m_pCurrentNodeKey)
                 ElseIf GetNodeType(m_pCurrentNodeKey) = "SeriesLayout" Then
-                    pCopiedLayout = m_MLCSeriesLayoutManager.Copy(m_pCurrentNodeKey)
+                    pCopiedLayout = m_FENDEVEXSeriesLayoutManager.Copy(m_pCurrentNodeKey)
                 ElseIf GetNodeType(m_pCurrentNodeKey) = "SectionTemplate" Then
-                    pCopiedLayout = m_MLCBookLayoutManager.CopyTemplate(m_pCurrentNodeKey)
+                    pCopiedLayout = m_FENDEVEXBookLayoutManager.CopyTemplate(m_pCurrentNodeKey)
                 Else
                     ' Any other node type ends the move with nothing added or removed.
                     pCopiedLayout = Nothing
@@ -355,26 +351,26 @@ Partial Public Class TOCWindow
                 End If
 
                 If GetNodeType(m_DragDropNodeKey) = "PageLayouts" Or GetNodeType(m_DragDropNodeKey) = "PageLayout" Then
-                    m_MLCPageLayoutManager.Add(pCopiedLayout, sLayoutListText)
+                    m_FENDEVEXPageLayoutManager.Add(pCopiedLayout, sLayoutListText)
                 ElseIf GetNodeType(m_DragDropNodeKey) = "SeriesLayouts" Or GetNodeType(m_DragDropNodeKey) = "SeriesLayout" Then
-                    m_MLCSeriesLayoutManager.Add(pCopiedLayout, sLayoutListText)
+                    m_FENDEVEXSeriesLayoutManager.Add(pCopiedLayout, sLayoutListText)
                 ElseIf GetNodeType(m_DragDropNodeKey) = "Section" Or GetNodeType(m_DragDropNodeKey) = "SectionTemplate" Then
                     'get NodeKey of Parent Section
                     Dim SectionKey As String
                     If GetNodeType(m_DragDropNodeKey) = "Section" Then
                         SectionKey = m_DragDropNodeKey
                     Else 'template
-                        SectionKey = m_MLCBookLayoutManager.ParentSectionKey(m_DragDropNodeKey)
+                        SectionKey = m_FENDEVEXBookLayoutManager.ParentSectionKey(m_DragDropNodeKey)
                     End If
-                    m_MLCBookLayoutManager.AddTemplate(SectionKey, pCopiedLayout, sLayoutListText)
+                    m_FENDEVEXBookLayoutManager.AddTemplate(SectionKey, pCopiedLayout, sLayoutListText)
                 End If
                 'After successful transfer - remove the orig node
                 If GetNodeType(m_pCurrentNodeKey) = "PageLayout" Then
-                    m_MLCPageLayoutManager.Remove(m_pCurrentNodeKey)
+                    m_FENDEVEXPageLayoutManager.Remove(m_pCurrentNodeKey)
                 ElseIf GetNodeType(m_pCurrentNodeKey) = "SeriesLayout" Then
-                    m_MLCSeriesLayoutManager.Remove(m_pCurrentNodeKey)
+                    m_FENDEVEXSeriesLayoutManager.Remove(m_pCurrentNodeKey)
                 ElseIf GetNodeType(m_pCurrentNodeKey) = "SectionTemplate" Then
-                    m_MLCBookLayoutManager.RemoveTemplate(m_pCurrentNodeKey)
+                    m_FENDEVEXBookLayoutManager.RemoveTemplate(m_pCurrentNodeKey)
                 End If
                 'new keys should be auto-generated from the TLM-Add routines, grab these new keys from the structures and update the form-level nodekey vars for renaming processes
                 Dim sNewNodeKey As String
@@ -382,7 +378,7 @@ Partial Public Class TOCWindow
                 If GetNodeType(m_DragDropNodeKey) = "PageLayouts" Or GetNodeType(m_DragDropNodeKey) = "PageLayout" Then
                     ' Reads the entry at position Count, taken to be the item just appended by
                     ' Add.
-                    sNewNodeKey = m_MLCPageLayoutManager.Keys(m_MLCPageLayoutManager.Count)
+                    sNewNodeKey = m_FENDEVEXPageLayoutManager.Keys(m_FENDEVEXPageLayoutManager.Count)
                     ' The old key was just removed, so an active item that was moved must take
                     ' its new key or the active reference would point at nothing.
                     If m_pCurrentNodeKey = g_pActiveNodeKey Then
@@ -392,7 +388,7 @@ Partial Public Class TOCWindow
                     End If
                     m_pCurrentNodeKey = sNewNodeKey
                 ElseIf GetNodeType(m_DragDropNodeKey) = "SeriesLayouts" Or GetNodeType(m_DragDropNodeKey) = "SeriesLayout" Then
-                    sNewNodeKey = m_MLCSeriesLayoutManager.Keys(m_MLCSeriesLayoutManager.Count)
+                    sNewNodeKey = m_FENDEVEXSeriesLayoutManager.Keys(m_FENDEVEXSeriesLayoutManager.Count)
                     If m_pCurrentNodeKey = g_pActiveNodeKey Then
                         g_pActiveNodeKey = sNewNodeKey
                         ActiveNodeName = sNewNodeKey
@@ -404,11 +400,11 @@ Partial Public Class TOCWindow
                     If GetNodeType(m_DragDropNodeKey) = "Section" Then
                         SectionKey = m_DragDropNodeKey
                     Else 'template
-                        SectionKey = m_MLCBookLayoutManager.ParentSectionKey(m_DragDropNodeKey)
+                        SectionKey = m_FENDEVEXBookLayoutManager.ParentSectionKey(m_DragDropNodeKey)
                     End If
                     ' Same rule within the target section: the last template key is taken as
                     ' the one just added.
-                    sNewNodeKey = m_MLCBookLayoutManager.TemplateKeys(SectionKey)(m_MLCBookLayoutManager.TemplateCount(SectionKey))
+                    sNewNodeKey = m_FENDEVEXBookLayoutManager.TemplateKeys(SectionKey)(m_FENDEVEXBookLayoutManager.TemplateCount(SectionKey))
                     If m_pCurrentNodeKey = g_pActiveNodeKey Then
                         g_pActiveNodeKey = sNewNodeKey
                         ActiveNodeName = sNewNodeKey
@@ -443,7 +439,7 @@ CompleteMoveAndExit:
 
         pCmdId = New UID
         ' The command is looked up by its ProgID on the document's command bars.
-        pCmdId.Value = "MLCLayoutsCmds.RefreshLayout"
+        pCmdId.Value = "FENDEVEXLayoutsCmds.RefreshLayout"
         pCmdBars = m_application.Document.CommandBars
         pCmdItem = pCmdBars.Find(pCmdId, False, False)
         ' Find returns Nothing when the command is not loaded, and the click then does
@@ -459,7 +455,7 @@ CompleteMoveAndExit:
         Dim pCmdBars As ICommandBars
         pCmdId = New UID
         ' Same lookup as the refresh button; a missing command is ignored.
-        pCmdId.Value = "MLCLayoutsCmds.PreviewPages"
+        pCmdId.Value = "FENDEVEXLayoutsCmds.PreviewPages"
         pCmdBars = m_application.Document.CommandBars
         pCmdItem = pCmdBars.Find(pCmdId, False, False)
         If pCmdItem Is Nothing = False Then

@@ -1,4 +1,3 @@
-<Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
 Partial Class TOCWindow
 
     ''' <summary>
@@ -97,7 +96,7 @@ Partial Class TOCWindow
     Private WithEvents mnuDragDropMove As System.Windows.Forms.ToolStripMenuItem
     Private WithEvents mnuDragDropCancel As System.Windows.Forms.ToolStripMenuItem
     Private WithEvents mnuTreeViewContextMenu As System.Windows.Forms.ContextMenuStrip
-    Private WithEvents tvwLayouts As System.Windows.Forms.TreeView
+    Friend WithEvents tvwLayouts As System.Windows.Forms.TreeView
     Friend WithEvents tsbtnRefreshTOC As System.Windows.Forms.ToolStripButton
 
     Friend WithEvents ToolStrip1 As System.Windows.Forms.ToolStrip

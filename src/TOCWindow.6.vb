@@ -27,11 +27,11 @@ Partial Public Class TOCWindow
     ''' order matches the manager's new order.
     ''' </summary>
     Public Sub mnuMovePageLayoutTop_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
-        Me.m_FENDEVEXPageLayoutManager.MoveLayout(Me.m_pCurrentNodeKey, FENDEVEXPageLayoutManager.FENDEVEX_Move.FENDEVEX_MoveTop)
+        Me.m_FENDEVEXPageLayoutManager.MoveLayout(Me.m_pCurrentNodeKey, FENDEVEXPageLayoutManager.FENDEVEX_Move.FENDEVEX_Move_Top)
         RefreshTreeView()
     End Sub
     Public Sub mnuMovePageLayoutUp_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
-        Me.m_FENDEVEXPageLayoutManager.MoveLayout(Me.m_pCurrentNodeKey, FENDEVEXPageLayoutManager.FENDEVEX_Move.FENDEVEX_MoveUp)
+        Me.m_FENDEVEXPageLayoutManager.MoveLayout(Me.m_pCurrentNodeKey, FENDEVEXPageLayoutManager.FENDEVEX_Move.FENDEVEX_Move_Up)
         RefreshTreeView()
     End Sub
     Public Sub mnuNewBookLayout_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)

@@ -34,7 +34,6 @@ Imports FENDEVEXDynamicLegend
 Imports FENDEVEXAnchor
 Imports FENDEVEXDetailFrame
 
-<ComClass("F5B05993-4898-461E-BD8C-DC3A3B13E47C", "2B928374-2ED8-4843-8980-8BD02CCE0ACD", "C0917A74-02D3-4F17-BC2D-2887027FE28D")> _
 Partial Public Class TOCWindow
     Inherits System.Windows.Forms.UserControl
     Implements IDockableWindowDef
@@ -112,19 +111,19 @@ Partial Public Class TOCWindow
     ''' Moves act on the stored order; the tree is rebuilt afterwards to show it.
     ''' </summary>
     Public Sub mnuSectionMoveBottom_Click(ByVal eventSender As Object, ByVal eventArgs As EventArgs)
-        m_FENDEVEXBookLayoutManager.MoveSection(m_pCurrentNodeKey, FENDEVEXBookLayoutManager.FENDEVEX_Move.FENDEVEX_BOTTOM)
+        m_FENDEVEXBookLayoutManager.MoveSection(m_pCurrentNodeKey, FENDEVEXBookLayoutManager.FENDEVEX_Move.FENDEVEX_Move_Bottom)
         RefreshTreeView()
     End Sub
     Public Sub mnuSectionMoveDown_Click(ByVal eventSender As Object, ByVal eventArgs As EventArgs)
-        m_FENDEVEXBookLayoutManager.MoveSection(m_pCurrentNodeKey, FENDEVEXBookLayoutManager.FENDEVEX_Move.FENDEVEX_DOWN)
+        m_FENDEVEXBookLayoutManager.MoveSection(m_pCurrentNodeKey, FENDEVEXBookLayoutManager.FENDEVEX_Move.FENDEVEX_Move_Down)
         RefreshTreeView()
     End Sub
     Public Sub mnuSectionMoveTop_Click(ByVal eventSender As Object, ByVal eventArgs As EventArgs)
-        m_FENDEVEXBookLayoutManager.MoveSection(m_pCurrentNodeKey, FENDEVEXBookLayoutManager.FENDEVEX_Move.FENDEVEX_TOP)
+        m_FENDEVEXBookLayoutManager.MoveSection(m_pCurrentNodeKey, FENDEVEXBookLayoutManager.FENDEVEX_Move.FENDEVEX_Move_Top)
         RefreshTreeView()
     End Sub
     Public Sub mnuSectionMoveUp_Click(ByVal eventSender As Object, ByVal eventArgs As EventArgs)
-        m_FENDEVEXBookLayoutManager.MoveSection(m_pCurrentNodeKey, FENDEVEXBookLayoutManager.FENDEVEX_Move.FENDEVEX_UP)
+        m_FENDEVEXBookLayoutManager.MoveSection(m_pCurrentNodeKey, FENDEVEXBookLayoutManager.FENDEVEX_Move.FENDEVEX_Move_Up)
         RefreshTreeView()
     End Sub
     Public Sub mnuSectionProperties_Click(ByVal eventSender As Object, ByVal eventArgs As EventArgs)
@@ -332,19 +331,19 @@ Partial Public Class TOCWindow
         m_pCopyFromSectionTemplateLayout = m_pCurrentNode.Name
     End Sub
     Public Sub mnuSeriesTemplateMoveBottom_Click(ByVal eventSender As Object, ByVal eventArgs As EventArgs)
-        m_FENDEVEXSeriesLayoutManager.MoveTemplate(m_pCurrentNodeKey, FENDEVEXSeriesLayoutManager.FENDEVEX_Move.FENDEVEX_BOTTOM)
+        m_FENDEVEXSeriesLayoutManager.MoveTemplate(m_pCurrentNodeKey, FENDEVEXSeriesLayoutManager.FENDEVEX_Move.FENDEVEX_Move_Bottom)
         RefreshTreeView()
     End Sub
     Public Sub mnuSeriesTemplateMoveDown_Click(ByVal eventSender As Object, ByVal eventArgs As EventArgs)
-        m_FENDEVEXSeriesLayoutManager.MoveTemplate(m_pCurrentNodeKey, FENDEVEXSeriesLayoutManager.FENDEVEX_Move.FENDEVEX_DOWN)
+        m_FENDEVEXSeriesLayoutManager.MoveTemplate(m_pCurrentNodeKey, FENDEVEXSeriesLayoutManager.FENDEVEX_Move.FENDEVEX_Move_Down)
         RefreshTreeView()
     End Sub
     Public Sub mnuSeriesTemplateMoveTop_Click(ByVal eventSender As Object, ByVal eventArgs As EventArgs)
-        m_FENDEVEXSeriesLayoutManager.MoveTemplate(m_pCurrentNodeKey, FENDEVEXSeriesLayoutManager.FENDEVEX_Move.FENDEVEX_TOP)
+        m_FENDEVEXSeriesLayoutManager.MoveTemplate(m_pCurrentNodeKey, FENDEVEXSeriesLayoutManager.FENDEVEX_Move.FENDEVEX_Move_Top)
         RefreshTreeView()
     End Sub
     Public Sub mnuSeriesTemplateMoveUp_Click(ByVal eventSender As Object, ByVal eventArgs As EventArgs)
-        m_FENDEVEXSeriesLayoutManager.MoveTemplate(m_pCurrentNodeKey, FENDEVEXSeriesLayoutManager.FENDEVEX_Move.FENDEVEX_UP)
+        m_FENDEVEXSeriesLayoutManager.MoveTemplate(m_pCurrentNodeKey, FENDEVEXSeriesLayoutManager.FENDEVEX_Move.FENDEVEX_Move_Up)
         RefreshTreeView()
     End Sub
     Public Sub mnuSeriesTemplatePaste_Click(ByVal eventSender As Object, ByVal eventArgs As EventArgs)
@@ -505,7 +504,7 @@ Partial Public Class TOCWindow
         m_pCopyFromSectionTemplateLayout = m_pCurrentNode.Name
     End Sub
     Public Sub mnuTemplateMoveBottom_Click(ByVal eventSender As Object, ByVal eventArgs As EventArgs)
-        m_FENDEVEXBookLayoutManager.MoveTemplate(m_pCurrentNodeKey, FENDEVEXBookLayoutManager.FENDEVEX_Move.FENDEVEX_BOTTOM)
+        m_FENDEVEXBookLayoutManager.MoveTemplate(m_pCurrentNodeKey, FENDEVEXBookLayoutManager.FENDEVEX_Move.FENDEVEX_Move_Bottom)
         RefreshTreeView()
     End Sub
     Public Sub mnuShowToolbar_Click(ByVal eventSender As Object, ByVal eventArgs As EventArgs)

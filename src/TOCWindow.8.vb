@@ -12,8 +12,6 @@ Imports FENDEVEXExceptionHandler.HandledExceptionManager
 Imports ESRI.ArcGIS.Editor
 Imports FENDEVEXBookLayouts
 
-<ComClass("F5B05993-4898-461E-BD8C-DC3A3B13E47C", "2B928374-2ED8-4843-8980-8BD02CCE0ACD", "C0917A74-02D3-4F17-BC2D-2887027FE28D"), _
- ProgId("DormeNia.TOCWindow")> _
 Partial Public Class TOCWindow
     Inherits System.Windows.Forms.UserControl
     Implements IDockableWindowDef
@@ -396,7 +394,7 @@ NextLayoutKey:
                                             Else
                                                 ' When the name has no space, the label is only the
                                                 ' section page number.
-                                                tvwLayouts.Nodes.Find(pTemplateKey, True)(0).Nodes.Add(pTemplateKey & "Page" & pSectionPageNumberLocal, pStartingPageNumber + p - 1, 10, 10)
+                                                tvwLayouts.Nodes.Find(pTemplateKey, True)(0).Nodes.Add(pTemplateKey & "Page" & pSectionPageNumberLocal, CStr(pStartingPageNumber + p - 1), 10, 10)
                                                 tvwLayouts.Nodes.Find(pTemplateKey & "Page" & pSectionPageNumberLocal, True)(0).ContextMenuStrip = Me.mnuTreeViewContextMenu
                                             End If
                                         End If

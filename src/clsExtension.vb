@@ -79,7 +79,7 @@ Partial Public Class clsExtension
 
     End Sub
 
-    Private Sub OnNewDocument()
+    Private Sub OnNewDocument() Handles m_docEvents.NewDocument
         m_MXDoc = m_application.Document
 
         SetUpLayoutEvent(m_MXDoc.PageLayout)
@@ -88,7 +88,7 @@ Partial Public Class clsExtension
 
 
     End Sub
-    Private Sub OnOpenDocument()
+    Private Sub OnOpenDocument() Handles m_docEvents.OpenDocument
         m_MXDoc = m_application.Document
 
         SetUpLayoutEvent(m_MXDoc.PageLayout)
@@ -97,17 +97,17 @@ Partial Public Class clsExtension
 
     End Sub
 
-    Private Sub OnCloseDocument()
+    Private Sub OnCloseDocument() Handles m_docEvents.CloseDocument
     End Sub
 
-    Private Sub OnMapsChanged()
+    Private Sub OnMapsChanged() Handles m_docEvents.MapsChanged
         ' The map reference is replaced only when the focus map is a different object.
         If Not m_MapEvents Is m_MXDoc.FocusMap Then
             m_MapEvents = m_MXDoc.FocusMap
         End If
 
     End Sub
-    Private Sub OnFocusMapChanged()
+    Private Sub OnFocusMapChanged() Handles m_LayoutEvents.FocusMapChanged
 
         If Not m_MapEvents Is m_MXDoc.FocusMap Then
             m_MapEvents = m_MXDoc.FocusMap
@@ -116,7 +116,7 @@ Partial Public Class clsExtension
 
     End Sub
 
-    Private Sub OnItemAdded(ByVal Item As Object)
+    Private Sub OnItemAdded(ByVal Item As Object) Handles m_MapEvents.ItemAdded
         ' Remove extension properties if a map or layer is pasted into another map and the extension isn't loaded.
         Dim lIndex As Integer
         Dim pLayer As ILayer

@@ -1,0 +1,199 @@
+' Stand-in for the host's Geometry library (ESRI.ArcGIS.Geometry): plain page-unit geometry with only the
+' members that DormeNia and the host stand-in call.
+Imports System.Collections.Generic
+
+Namespace ESRI.ArcGIS.Geometry
+
+    Public Interface IGeometry
+        ReadOnly Property Envelope() As IEnvelope
+    End Interface
+
+    Public Interface IPoint
+        Inherits IGeometry
+        Property X() As Double
+        Property Y() As Double
+        Sub PutCoords(ByVal X As Double, ByVal Y As Double)
+    End Interface
+
+    Public Interface IEnvelope
+        Inherits IGeometry
+        Property XMin() As Double
+        Property YMin() As Double
+        Property XMax() As Double
+        Property YMax() As Double
+        ReadOnly Property Width() As Double
+        ReadOnly Property Height() As Double
+        ReadOnly Property LowerLeft() As IPoint
+        ReadOnly Property LowerRight() As IPoint
+        ReadOnly Property UpperLeft() As IPoint
+        Sub PutCoords(ByVal XMin As Double, ByVal YMin As Double, ByVal XMax As Double, ByVal YMax As Double)
+    End Interface
+
+    Public Interface IPointCollection
+        ReadOnly Property PointCount() As Integer
+        ReadOnly Property Point(ByVal i As Integer) As IPoint
+        Sub AddPoint(ByVal inPoint As IPoint)
+    End Interface
+
+    Public Interface IPolyline
+        Inherits IGeometry
+    End Interface
+
+    Public Interface IPolygon
+        Inherits IGeometry
+    End Interface
+
+    Public Interface ISegmentCollection
+        Sub SetRectangle(ByVal inEnvelope As IEnvelope)
+    End Interface
+
+    Public Class PointClass
+        Implements IPoint
+        Private m_x, m_y As Double
+        Public Property X() As Double Implements IPoint.X
+            Get
+                Return m_x
+            End Get
+            Set(ByVal value As Double)
+                m_x = value
+            End Set
+        End Property
+        Public Property Y() As Double Implements IPoint.Y
+            Get
+                Return m_y
+            End Get
+            Set(ByVal value As Double)
+                m_y = value
+            End Set
+        End Property
+        Public Sub PutCoords(ByVal X As Double, ByVal Y As Double) Implements IPoint.PutCoords
+            m_x = X
+            m_y = Y
+        End Sub
+        Public ReadOnly Property Envelope() As IEnvelope Implements IGeometry.Envelope
+            Get
+                Dim pEnv As New EnvelopeClass
+                pEnv.PutCoords(m_x, m_y, m_x, m_y)
+                Return pEnv
+            End Get
+        End Property
+    End Class
+
+    Public Class EnvelopeClass
+        Implements IEnvelope
+        Private m_xMin, m_yMin, m_xMax, m_yMax As Double
+        Public Property XMin() As Double Implements IEnvelope.XMin
+            Get
+                Return m_xMin
+            End Get
+            Set(ByVal value As Double)
+                m_xMin = value
+            End Set
+        End Property
+        Public Property YMin() As Double Implements IEnvelope.YMin
+            Get
+                Return m_yMin
+            End Get
+            Set(ByVal value As Double)
+                m_yMin = value
+            End Set
+        End Property
+        Public Property XMax() As Double Implements IEnvelope.XMax
+            Get
+                Return m_xMax
+            End Get
+            Set(ByVal value As Double)
+                m_xMax = value
+            End Set
+        End Property
+        Public Property YMax() As Double Implements IEnvelope.YMax
+            Get
+                Return m_yMax
+            End Get
+            Set(ByVal value As Double)
+                m_yMax = value
+            End Set
+        End Property
+        Public ReadOnly Property Width() As Double Implements IEnvelope.Width
+            Get
+                Return m_xMax - m_xMin
+            End Get
+        End Property
+        Public ReadOnly Property Height() As Double Implements IEnvelope.Height
+            Get
+                Return m_yMax - m_yMin
+            End Get
+        End Property
+        Private Function Corner(ByVal X As Double, ByVal Y As Double) As IPoint
+            Dim pPoint As New PointClass
+            pPoint.PutCoords(X, Y)
+            Return pPoint
+        End Function
+        Public ReadOnly Property LowerLeft() As IPoint Implements IEnvelope.LowerLeft
+            Get
+                Return Corner(m_xMin, m_yMin)
+            End Get
+        End Property
+        Public ReadOnly Property LowerRight() As IPoint Implements IEnvelope.LowerRight
+            Get
+                Return Corner(m_xMax, m_yMin)
+            End Get
+        End Property
+        Public ReadOnly Property UpperLeft() As IPoint Implements IEnvelope.UpperLeft
+            Get
+                Return Corner(m_xMin, m_yMax)
+            End Get
+        End Property
+        Public Sub PutCoords(ByVal XMin As Double, ByVal YMin As Double, ByVal XMax As Double, ByVal YMax As Double) Implements IEnvelope.PutCoords
+            m_xMin = XMin
+            m_yMin = YMin
+            m_xMax = XMax
+            m_yMax = YMax
+        End Sub
+        Public ReadOnly Property Envelope() As IEnvelope Implements IGeometry.Envelope
+            Get
+                Return Me
+            End Get
+        End Property
+    End Class
+
+    ''' <summary>A path of points; Polygon closes its ring when drawn.</summary>
+    Public Class PolylineClass
+        Implements IPolyline, IPointCollection
+        Protected ReadOnly m_points As New List(Of IPoint)
+        Public ReadOnly Property PointCount() As Integer Implements IPointCollection.PointCount
+            Get
+                Return m_points.Count
+            End Get
+        End Property
+        Public ReadOnly Property Point(ByVal i As Integer) As IPoint Implements IPointCollection.Point
+            Get
+                Return m_points(i)
+            End Get
+        End Property
+        Public Sub AddPoint(ByVal inPoint As IPoint) Implements IPointCollection.AddPoint
+            m_points.Add(inPoint)
+        End Sub
+        Public ReadOnly Property Envelope() As IEnvelope Implements IGeometry.Envelope
+            Get
+                Dim pEnv As New EnvelopeClass
+                If m_points.Count = 0 Then Return pEnv
+                pEnv.PutCoords(m_points.Min(Function(p) p.X), m_points.Min(Function(p) p.Y), m_points.Max(Function(p) p.X), m_points.Max(Function(p) p.Y))
+                Return pEnv
+            End Get
+        End Property
+    End Class
+
+    Public Class Polygon
+        Inherits PolylineClass
+        Implements IPolygon, ISegmentCollection
+        Public Sub SetRectangle(ByVal inEnvelope As IEnvelope) Implements ISegmentCollection.SetRectangle
+            m_points.Clear()
+            m_points.Add(inEnvelope.LowerLeft)
+            m_points.Add(inEnvelope.UpperLeft)
+            m_points.Add(New PointClass With {.X = inEnvelope.XMax, .Y = inEnvelope.YMax})
+            m_points.Add(inEnvelope.LowerRight)
+        End Sub
+    End Class
+
+End Namespace
