@@ -79,6 +79,7 @@ Public Class DockableWindow
     Public ReadOnly Property ID As Guid
     Public ReadOnly Property Definition As IDockableWindowDef
     Public ReadOnly Property Frame As New Panel With {.Dock = DockStyle.Right, .Width = 280, .Visible = False}
+    Private m_shown As Boolean
 
     Public Sub New(ByVal gID As Guid, ByVal pDef As IDockableWindowDef, ByVal pForm As MainForm)
         ID = gID
@@ -94,11 +95,13 @@ Public Class DockableWindow
         pForm.AddDockableWindow(Me)
     End Sub
 
+    ''' <summary>Shown by Show(True) until Show(False), whether or not the main window is on screen.</summary>
     Public Function IsVisible() As Boolean Implements IDockableWindow.IsVisible
-        Return Frame.Visible
+        Return m_shown
     End Function
 
     Public Sub Show(ByVal Show As Boolean) Implements IDockableWindow.Show
+        m_shown = Show
         Frame.Visible = Show
     End Sub
 End Class

@@ -196,10 +196,6 @@ Namespace ESRI.ArcGIS.Carto
             RaiseEvent Refreshed(Me, EventArgs.Empty)
         End Sub
 
-        Public Sub RaiseFocusMapChanged()
-            RaiseEvent FocusMapChanged()
-        End Sub
-
         Public Function Clone() As Object Implements ICloneable.Clone
             Dim pCopy As New PageLayout With {.Width = Width, .Height = Height}
             pCopy.m_elements = m_elements.ConvertAll(Function(e) DirectCast(DirectCast(e, ICloneable).Clone(), IElement))

@@ -147,7 +147,10 @@ Public Class FENDEVEXLayoutsExtension
         LayoutStore.Clear()
     End Sub
 
+    ''' <summary>A template keeps only the active layout (the document's own), so nothing is written to it.</summary>
     Public Sub Save(ByVal Stream As IVariantStream) Implements IPersistVariant.Save
+        Dim pApp As IApplication = New AppRef
+        If pApp.Document.Type = esriDocumentType.esriDocumentTypeTemplate Then Exit Sub
         Stream.Write(1)
         For Each pList As List(Of StoredLayout) In LayoutStore.AllLists()
             Stream.Write(pList.Count)
