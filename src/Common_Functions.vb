@@ -288,13 +288,15 @@ ErrorHandler:
 	''' <summary>
 	''' Drops the last path segment and keeps a trailing backslash: "C:\a\b.dll" gives "C:\a\". For
 	''' "\\srv\share\x.dll" the empty leading segments are skipped and "\\" is put back, giving
-	''' "\\srv\share\". Input with no backslash gives "\".
+	''' "\\srv\share\". Input with no backslash gives "\", but a "/" path (as Mono gives) keeps
+	''' its folder with a trailing "/": "/a/b.dll" gives "/a/".
 	''' </summary>
 	Private Function RemoveFileName(ByVal sPath As String) As String
 		'Take a string of directories and an assumed file name, and return the path minus file name
 		Dim sTemp() As String
 		Dim iCounter As Short
 		
+		If InStr(sPath, "\") = 0 And InStr(sPath, "/") > 0 Then Return Left(sPath, InStrRev(sPath, "/"))
 		sTemp = Split(sPath, "\")
 		
 		RemoveFileName = ""
