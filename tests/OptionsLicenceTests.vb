@@ -31,7 +31,9 @@ Public Class OptionsLicenceTests
 
     <Fact>
     Public Sub OptionsDialogShowsTheSettingsAndApplyOrOKChangeTheTree()
-        Dim pWindow As TOCWindow = Window(HostWithSeries())
+        Dim pApp As ArcMapApplication = HostWithSeries()
+        Dim pWindow As TOCWindow = Window(pApp)
+        pApp.MainForm.Show()
         g_bActivateOnSingleClick = False
         Assert.Equal({"North Sheet", "Centre Sheet", "South Sheet", "East Sheet"}, SeriesPages(pWindow))
         Dim sShown As String = "", pAfterApply As String() = Nothing, bOpenAfterApply As Boolean
@@ -50,6 +52,8 @@ Public Class OptionsLicenceTests
         Assert.Equal({"North Sheet", "Centre Sheet", "..."}, pAfterApply)
         Assert.True(bOpenAfterApply)
         Assert.True(pDialog.IsDisposed)
+        Assert.True(pApp.MainForm.Enabled)
+        pApp.MainForm.Close()
         Assert.Empty(SeriesPages(pWindow))
         Assert.Equal(2, g_lListPagesMaximum)
     End Sub
