@@ -45,9 +45,12 @@ Public Class CommandBar
     Implements ICommandBar, ICommandItem
     Public ReadOnly Property ProgID As String
     Public ReadOnly Property Strip As New ToolStrip With {.Visible = False}
+    ''' <summary>The ProgIDs of the toolbar's commands.</summary>
+    Public ReadOnly Property Items As IList(Of String)
 
     Public Sub New(ByVal sProgID As String, ByVal pToolbar As BaseToolbar, ByVal pApp As ArcMapApplication)
         ProgID = sProgID
+        Items = pToolbar.Items
         Strip.Items.Add(New ToolStripLabel(pToolbar.Caption))
         For Each sItem As String In pToolbar.Items
             Dim sCommand As String = sItem

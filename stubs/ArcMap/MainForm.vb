@@ -59,9 +59,12 @@ Public Class MainForm
         End Using
     End Sub
 
-    ''' <summary>One button a command, with its caption and bitmap; the toolbars the add-ins define below.</summary>
+    ''' <summary>
+    ''' One button a command that no toolbar holds, with its caption and bitmap; the toolbars the add-ins
+    ''' define below.
+    ''' </summary>
     Public Sub AddCommands()
-        For Each pCommand As BaseCommand In m_app.Commands
+        For Each pCommand As BaseCommand In m_app.Commands.Where(Function(c) Not m_app.Toolbars.Any(Function(t) t.Items.Contains(ArcMapApplication.ProgID(c.GetType))))
             Dim pThis As BaseCommand = pCommand
             Dim pButton As New ToolStripButton(pCommand.Caption, pCommand.Bitmap, Sub() pThis.OnClick()) With {.Tag = pCommand, .ToolTipText = pCommand.Tooltip, .DisplayStyle = ToolStripItemDisplayStyle.ImageAndText}
             m_commandStrip.Items.Add(pButton)
