@@ -295,7 +295,7 @@ Partial Public Class TOCWindow
             End If
           End If
           If isMLchildren Then
-            m_pSelriNexElements.Add(pElement)
+            m_pSelriNexElements.Add(MLelement)
             pElementProperties = MLelement
             txtName = pElementProperties.Name
             If Len(txtName) <= 0 Then txtName = "Unnamed Element"
