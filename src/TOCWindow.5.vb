@@ -291,7 +291,7 @@ Partial Public Class TOCWindow
                     pNodeActivePage.Text = pNodeActivePage.Text
                 End If
             Else
-                pNodeMAXPage = tvwLayouts.Nodes.Find(m_pCurrentNode.Name & "Page$$MAX", True)
+                pNodeMAXPage = tvwLayouts.Nodes.Find(m_pCurrentNode.Name & "Page" & lActivePage, True)
                 If pNodeMAXPage.Length > 0 Then
                     pNodeActivePage = tvwLayouts.Nodes.Find(m_pCurrentNode.Name & "Page" & lActivePage, True)(0)
                     pNodeActivePage.NodeFont = New Drawing.Font(tvwLayouts.Font, FontStyle.Bold)

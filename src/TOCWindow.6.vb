@@ -233,7 +233,7 @@ Partial Public Class TOCWindow
                         m_FENDEVEXPageLayoutManager.Activate(pNewKey)
                     ElseIf pTotalSeriesLayoutCount > 0 Then
                         pNewKey = m_FENDEVEXSeriesLayoutManager.Keys(1)
-                        m_FENDEVEXBookLayoutManager.ActivateTemplate(pNewKey)
+                        m_FENDEVEXSeriesLayoutManager.Activate(pNewKey)
                     End If
                     g_pActiveNodeKey = pNewKey
                     m_pCurrentNodeKey = pNewKey
@@ -405,7 +405,7 @@ Partial Public Class TOCWindow
                         m_FENDEVEXPageLayoutManager.Activate(pNewKey)
                     ElseIf pTotalSeriesLayoutCount > 0 Then
                         pNewKey = m_FENDEVEXSeriesLayoutManager.Keys(1)
-                        m_FENDEVEXBookLayoutManager.ActivateTemplate(pNewKey)
+                        m_FENDEVEXSeriesLayoutManager.Activate(pNewKey)
                     End If
                     g_pActiveNodeKey = pNewKey
                     m_pCurrentNodeKey = pNewKey
@@ -441,7 +441,7 @@ Partial Public Class TOCWindow
                 MsgBox("There must always be at least one layout in document!" & vbNewLine & vbNewLine & "Creating default layout.", MsgBoxStyle.Information, "Creating Default Layout")
 
                 m_FENDEVEXPageLayoutManager.AddNew()
-                m_FENDEVEXSeriesLayoutManager.Remove(m_pCurrentNode.Name)
+                m_FENDEVEXBookLayoutManager.RemoveTemplate(m_pCurrentNode.Name)
                 Dim pDefaultKey As String = m_FENDEVEXPageLayoutManager.Keys(1)
                 m_FENDEVEXPageLayoutManager.Activate(pDefaultKey)
                 g_pActiveNodeKey = pDefaultKey
@@ -464,7 +464,7 @@ Partial Public Class TOCWindow
             ' one. Otherwise only the selection key changes.
             If m_pCurrentNode.Name = g_pActiveNodeKey Then
                 If pNewKey = "" Then
-                    m_FENDEVEXSeriesLayoutManager.Remove(m_pCurrentNode.Name)
+                    m_FENDEVEXBookLayoutManager.RemoveTemplate(m_pCurrentNode.Name)
                     If pTotalPageLayoutCount > 0 Then
                         pNewKey = m_FENDEVEXPageLayoutManager.Keys(1)
                         m_FENDEVEXPageLayoutManager.Activate(pNewKey)
