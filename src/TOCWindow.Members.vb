@@ -49,8 +49,17 @@ Partial Public Class TOCWindow
         AddHandler pDocEvents.OpenDocument, AddressOf OnOpenDocument
     End Sub
 
-    ''' <summary>Joins the menu items, toolbar buttons, tree and element list to their handlers.</summary>
+    ''' <summary>
+    ''' Joins the menu items, toolbar buttons, tree and element list to their handlers, and hands the
+    ''' menu items over to the tree's context menu.
+    ''' </summary>
     Private Sub SetUpControlEvents()
+        ' The context menu takes its items from MainMenu1's hidden drop-downs as it opens. Under Mono
+        ' an item added to a second strip stays in the first, whose layout takes it back and hides
+        ' it, so the drop-downs let their items go first.
+        For Each pMenu As ToolStripMenuItem In MainMenu1.Items
+            pMenu.DropDownItems.Clear()
+        Next
         AddHandler tsbtnRefreshTOC.Click, AddressOf tsbtnRefreshTOC_Click
         AddHandler tsbtnRefreshLayout.Click, AddressOf tsbtnRefreshLayout_Click
         AddHandler tsbtnPreview.Click, AddressOf tsbtnPreview_Click

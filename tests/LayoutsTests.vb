@@ -208,12 +208,31 @@ Public Class LayoutsTests
         Act("SectionTemplate3", AddressOf m_window.mnuTemplateMoveUp_Click)
         Assert.Equal({"SeriesLayout2,SeriesLayout1", "Book2,Book1", "Section2,Section1", "SectionTemplate3,SectionTemplate1"}, {Joined(Series.Keys), Joined(Books.BookKeys), Joined(Books.SectionKeys("Book1")), Joined(Books.TemplateKeys("Section1"))})
 
-        For Each sKey As String In {"PageLayout2", "PageLayout1"}
+    End Sub
+
+    <Fact>
+    Public Sub TheContextMenuOffersEachKindItsItemsWithMovesEnabledByPosition()
+        BuildAll()
+        Pages.AddNew()
+        m_window.RefreshTOC()
+        m_app.MainForm.Show()
+        m_app.DockableWindows.Single().Show(True)
+        Dim pMenu As ContextMenuStrip = Member(Of ContextMenuStrip)(m_window, "mnuTreeViewContextMenu")
+        Dim pShown As New List(Of String)
+        For Each sKey As String In {"PageLayouts", "PageLayout1", "PageLayout2", "SeriesLayout1", "Book1", "Section1", "SectionTemplate1", "SeriesLayout1Page1"}
             m_window.SetCurrent(sKey)
-            m_window.TreeViewContextMenu_Opening(Nothing, New System.ComponentModel.CancelEventArgs)
-            Assert.Equal(sKey = "PageLayout1", Member(Of ToolStripMenuItem)(m_window, "mnuMovePageLayoutTop").Enabled)
-            Assert.Equal(sKey = "PageLayout2", Member(Of ToolStripMenuItem)(m_window, "mnuMovePageLayoutBottom").Enabled)
+            pMenu.Show(m_window.tvwLayouts, System.Drawing.Point.Empty)
+            Application.DoEvents()
+            pShown.Add(String.Join(",", pMenu.Items.Cast(Of ToolStripItem).Where(Function(i) i.Visible AndAlso i.Text <> "").Select(Function(i) i.Text)))
+            pMenu.Close()
+            If sKey.StartsWith("PageLayout") AndAlso sKey.Length > 11 Then
+                Assert.Equal(sKey = "PageLayout2", Member(Of ToolStripMenuItem)(m_window, "mnuMovePageLayoutTop").Enabled)
+                Assert.Equal(sKey = "PageLayout1", Member(Of ToolStripMenuItem)(m_window, "mnuMovePageLayoutBottom").Enabled)
+            End If
         Next
+        m_app.MainForm.Close()
+        Assert.Equal({"New Page Layout,Paste,Hide/Show Series and Book Pages,Show Layout Manager Toolbar...", "Activate,Rename...,Order,Copy,Paste,Remove...", "Activate,Rename...,Order,Copy,Paste,Remove...", "Activate,Rename...,Order,Copy,Paste,Remove...", "New Section,Rename...,Order,Remove...",
+                      "New Template *,Rename...,Order,Paste*,Remove Section...,Section Properties...,* Pro License Required For Multiple Templates", "Activate,Rename...,Order,Copy,Paste*,Remove...,* Pro License Required For Multiple Templates", "Display Page"}, pShown)
     End Sub
 
     <Fact>
