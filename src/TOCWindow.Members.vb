@@ -80,6 +80,13 @@ Partial Public Class TOCWindow
         AddHandler tvwLayouts.ItemDrag, AddressOf tvwLayouts_ItemDrag
         AddHandler tvwLayouts.NodeMouseClick, AddressOf tvwLayouts_NodeMouseClick
         AddHandler tvwLayouts.NodeMouseDoubleClick, AddressOf tvwLayouts_NodeMouseDoubleClick
+        ' Mono opens a node's context menu as the right button goes down, before NodeMouseClick (raised
+        ' as it comes up) has made the node current for the menu's Opening handler; so the click is
+        ' passed on as the button goes down as well.
+        AddHandler tvwLayouts.MouseDown, Sub(sender As Object, e As MouseEventArgs)
+                                             Dim pNode As TreeNode = tvwLayouts.GetNodeAt(e.Location)
+                                             If e.Button = MouseButtons.Right AndAlso pNode IsNot Nothing Then tvwLayouts_NodeMouseClick(sender, New TreeNodeMouseClickEventArgs(pNode, e.Button, e.Clicks, e.X, e.Y))
+                                         End Sub
         AddHandler mnuActivateTemplate.Click, AddressOf mnuActivateTemplate_Click
         AddHandler mnuBookLayoutMoveBottom.Click, AddressOf mnuBookLayoutMoveBottom_Click
         AddHandler mnuBookLayoutMoveDown.Click, AddressOf mnuBookLayoutMoveDown_Click

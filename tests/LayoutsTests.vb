@@ -220,7 +220,8 @@ Public Class LayoutsTests
         Dim pMenu As ContextMenuStrip = Member(Of ContextMenuStrip)(m_window, "mnuTreeViewContextMenu")
         Dim pShown As New List(Of String)
         For Each sKey As String In {"PageLayouts", "PageLayout1", "PageLayout2", "SeriesLayout1", "Book1", "Section1", "SectionTemplate1", "SeriesLayout1Page1"}
-            m_window.SetCurrent(sKey)
+            Dim pAt As System.Drawing.Rectangle = Node(sKey).Bounds
+            Raise("OnMouseDown", New MouseEventArgs(MouseButtons.Right, 1, pAt.X + 2, pAt.Y + 2, 0))
             pMenu.Show(m_window.tvwLayouts, System.Drawing.Point.Empty)
             Application.DoEvents()
             pShown.Add(String.Join(",", pMenu.Items.Cast(Of ToolStripItem).Where(Function(i) i.Visible AndAlso i.Text <> "").Select(Function(i) i.Text)))
