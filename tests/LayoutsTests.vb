@@ -98,6 +98,10 @@ Public Class LayoutsTests
         Return String.Join(",", pKeys.Cast(Of String)())
     End Function
 
+    Private Function Names(ByVal pNodes As TreeNodeCollection) As IEnumerable(Of String)
+        Return pNodes.Cast(Of TreeNode).SelectMany(Function(n) {n.Name}.Concat(Names(n.Nodes)))
+    End Function
+
     Private Function Tree() As String
         Return TreeText(m_window).Replace(vbLf, "|")
     End Function
@@ -106,6 +110,9 @@ Public Class LayoutsTests
     Public Sub TreeListsLayoutsSeriesPagesAndBookPagesNumberedThroughTheBook()
         BuildAll()
         Assert.Equal("Page Layouts|  Default Layout (Active)|Map Series Layouts|  Atlas|    North|    South|    East|Book Layouts|  Book 1|    Section 1|      T1|        A (1)|        B (2)|    Section 2|      T2|        Sheet (3)|        Sheet (4)|        5", Tree())
+        Node("SeriesLayout1").Collapse()
+        m_window.RefreshTOC()
+        Assert.Equal({False, True}, {Node("SeriesLayout1").IsExpanded, Node("SectionTemplate2").IsExpanded})
     End Sub
 
     <Fact>
@@ -117,6 +124,7 @@ Public Class LayoutsTests
         Act("Section1", AddressOf m_window.mnuSectionNewTemplate_Click)
         Assert.Equal({"Can't Add Template!"}, Act("Section1", AddressOf m_window.mnuSectionNewTemplate_Click))
         Assert.Equal("Page Layouts|  Default Layout (Active)|  Page Layout 2|Map Series Layouts|  Series Template 1|Book Layouts|  Book 1|    Section 1|      Template 1", Tree())
+        Assert.Equal(9, Names(m_window.tvwLayouts.Nodes).Distinct().Count())
     End Sub
 
     <Fact>
