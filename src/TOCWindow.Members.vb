@@ -49,8 +49,17 @@ Partial Public Class TOCWindow
         AddHandler pDocEvents.OpenDocument, AddressOf OnOpenDocument
     End Sub
 
-    ''' <summary>Joins the menu items, toolbar buttons, tree and element list to their handlers.</summary>
+    ''' <summary>
+    ''' Joins the menu items, toolbar buttons, tree and element list to their handlers, and hands the
+    ''' menu items over to the tree's context menu.
+    ''' </summary>
     Private Sub SetUpControlEvents()
+        ' The context menu takes its items from MainMenu1's hidden drop-downs as it opens. Under Mono
+        ' an item added to a second strip stays in the first, whose layout takes it back and hides
+        ' it, so the drop-downs let their items go first.
+        For Each pMenu As ToolStripMenuItem In MainMenu1.Items
+            pMenu.DropDownItems.Clear()
+        Next
         AddHandler tsbtnRefreshTOC.Click, AddressOf tsbtnRefreshTOC_Click
         AddHandler tsbtnRefreshLayout.Click, AddressOf tsbtnRefreshLayout_Click
         AddHandler tsbtnPreview.Click, AddressOf tsbtnPreview_Click
@@ -71,6 +80,13 @@ Partial Public Class TOCWindow
         AddHandler tvwLayouts.ItemDrag, AddressOf tvwLayouts_ItemDrag
         AddHandler tvwLayouts.NodeMouseClick, AddressOf tvwLayouts_NodeMouseClick
         AddHandler tvwLayouts.NodeMouseDoubleClick, AddressOf tvwLayouts_NodeMouseDoubleClick
+        ' Mono opens a node's context menu as the right button goes down, before NodeMouseClick (raised
+        ' as it comes up) has made the node current for the menu's Opening handler; so the click is
+        ' passed on as the button goes down as well.
+        AddHandler tvwLayouts.MouseDown, Sub(sender As Object, e As MouseEventArgs)
+                                             Dim pNode As TreeNode = tvwLayouts.GetNodeAt(e.Location)
+                                             If e.Button = MouseButtons.Right AndAlso pNode IsNot Nothing Then tvwLayouts_NodeMouseClick(sender, New TreeNodeMouseClickEventArgs(pNode, e.Button, e.Clicks, e.X, e.Y))
+                                         End Sub
         AddHandler mnuActivateTemplate.Click, AddressOf mnuActivateTemplate_Click
         AddHandler mnuBookLayoutMoveBottom.Click, AddressOf mnuBookLayoutMoveBottom_Click
         AddHandler mnuBookLayoutMoveDown.Click, AddressOf mnuBookLayoutMoveDown_Click
