@@ -392,7 +392,7 @@ Partial Public Class TOCWindow
             Me.mnuSeriesLayoutsPaste.Enabled = True
             Me.mnuSeriesTemplateActivate.Enabled = True
             Me.mnuSeriesTemplateRename.Enabled = True
-            Me.mnuMovePageLayout.Enabled = True
+            Me.mnuSeriesTemplateMove.Enabled = True
             Me.mnuSeriesTemplateCopy.Enabled = True
             Me.mnuSeriesTemplatePaste.Enabled = True
             Me.mnuSeriesTemplateRemove.Enabled = True
@@ -440,7 +440,7 @@ Partial Public Class TOCWindow
                 Me.mnuSeriesLayoutsPaste.Enabled = True
                 Me.mnuSeriesTemplateActivate.Enabled = True
                 Me.mnuSeriesTemplateRename.Enabled = True
-                Me.mnuMovePageLayout.Enabled = True
+                Me.mnuSeriesTemplateMove.Enabled = True
                 Me.mnuSeriesTemplateCopy.Enabled = True
                 Me.mnuSeriesTemplatePaste.Enabled = True
                 Me.mnuSeriesTemplateRemove.Enabled = True
@@ -485,7 +485,7 @@ Partial Public Class TOCWindow
                 Me.mnuSeriesLayoutsPaste.Enabled = False
                 Me.mnuSeriesTemplateActivate.Enabled = True
                 Me.mnuSeriesTemplateRename.Enabled = False
-                Me.mnuMovePageLayout.Enabled = False
+                Me.mnuSeriesTemplateMove.Enabled = False
                 Me.mnuSeriesTemplateCopy.Enabled = False
                 Me.mnuSeriesTemplatePaste.Enabled = False
                 Me.mnuSeriesTemplateRemove.Enabled = False

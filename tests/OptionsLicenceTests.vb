@@ -106,7 +106,7 @@ Public Class OptionsLicenceTests
         For Each sItem As String In {"mnuPageLayoutActivate", "mnuSeriesTemplateActivate", "mnuActivateTemplate"}
             Assert.True(Member(Of ToolStripMenuItem)(pWindow, sItem).Enabled, sItem)
         Next
-        For Each sItem As String In {"mnuNewPageLayout", "mnuRenamePageLayout", "mnuSeriesLayoutPageSetDefault", "mnuNewBookLayout", "mnuRemoveTemplate"}
+        For Each sItem As String In {"mnuNewPageLayout", "mnuRenamePageLayout", "mnuSeriesTemplateMove", "mnuSeriesLayoutPageSetDefault", "mnuNewBookLayout", "mnuRemoveTemplate"}
             Assert.False(Member(Of ToolStripMenuItem)(pWindow, sItem).Enabled, sItem)
         Next
     End Sub
