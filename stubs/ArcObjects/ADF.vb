@@ -79,84 +79,34 @@ End Namespace
 Namespace ESRI.ArcGIS.ADF.CATIDs
 
     ''' <summary>
-    ''' Writes a class's membership of a component category under its CLSID key, e.g.
+    ''' A component category: writes a class's membership under its CLSID key, e.g.
     ''' HKEY_CLASSES_ROOT\CLSID\{class}\Implemented Categories\{category}, and removes it again.
     ''' </summary>
-    Public MustInherit Class ComponentCategory
-        Protected Shared Sub Register(ByVal regKey As String, ByVal categoryID As String)
-            Microsoft.Win32.Registry.SetValue(regKey & "\Implemented Categories\{" & categoryID & "}", "", "")
+    Public Class ComponentCategory
+        Public ReadOnly Property ID As String
+
+        Public Sub New(ByVal categoryID As String)
+            ID = categoryID
         End Sub
 
-        Protected Shared Sub Unregister(ByVal regKey As String, ByVal categoryID As String)
-            Dim sSubKey As String = regKey.Substring(regKey.IndexOf("\") + 1) & "\Implemented Categories\{" & categoryID & "}"
+        Public Sub Register(ByVal regKey As String)
+            Microsoft.Win32.Registry.SetValue(regKey & "\Implemented Categories\{" & ID & "}", "", "")
+        End Sub
+
+        Public Sub Unregister(ByVal regKey As String)
+            Dim sSubKey As String = regKey.Substring(regKey.IndexOf("\") + 1) & "\Implemented Categories\{" & ID & "}"
             Microsoft.Win32.Registry.ClassesRoot.DeleteSubKey(sSubKey, False)
         End Sub
     End Class
 
-    Public NotInheritable Class MxExtension
-        Inherits ComponentCategory
-        Public Const ID As String = "F392533F-1C67-41E4-B0F8-4292DF100507"
-        Public Overloads Shared Sub Register(ByVal regKey As String)
-            Register(regKey, ID)
-        End Sub
-        Public Overloads Shared Sub Unregister(ByVal regKey As String)
-            Unregister(regKey, ID)
-        End Sub
-    End Class
-
-    Public NotInheritable Class MxCommands
-        Inherits ComponentCategory
-        Public Const ID As String = "B7A1B1FE-61F2-4D63-9E2C-CE6C77F76D98"
-        Public Overloads Shared Sub Register(ByVal regKey As String)
-            Register(regKey, ID)
-        End Sub
-        Public Overloads Shared Sub Unregister(ByVal regKey As String)
-            Unregister(regKey, ID)
-        End Sub
-    End Class
-
-    Public NotInheritable Class MxDockableWindows
-        Inherits ComponentCategory
-        Public Const ID As String = "D0C56BB1-432F-4476-9894-F2E60009548D"
-        Public Overloads Shared Sub Register(ByVal regKey As String)
-            Register(regKey, ID)
-        End Sub
-        Public Overloads Shared Sub Unregister(ByVal regKey As String)
-            Unregister(regKey, ID)
-        End Sub
-    End Class
-
-    Public NotInheritable Class GxDockableWindows
-        Inherits ComponentCategory
-        Public Const ID As String = "57353FD2-B3A3-4690-BAC0-C2D8BD393BB0"
-        Public Overloads Shared Sub Register(ByVal regKey As String)
-            Register(regKey, ID)
-        End Sub
-        Public Overloads Shared Sub Unregister(ByVal regKey As String)
-            Unregister(regKey, ID)
-        End Sub
-    End Class
-
-    Public NotInheritable Class SxDockableWindows
-        Inherits ComponentCategory
-        Public Const ID As String = "2857DEB0-3D60-4E3A-86D1-2818EF15FF22"
-        Public Overloads Shared Sub Register(ByVal regKey As String)
-            Register(regKey, ID)
-        End Sub
-        Public Overloads Shared Sub Unregister(ByVal regKey As String)
-            Unregister(regKey, ID)
-        End Sub
-    End Class
-
-    Public NotInheritable Class GMxDockableWindows
-        Inherits ComponentCategory
-        Public Const ID As String = "8FC55D02-611A-4F5A-A55F-7F882DBCA781"
-        Public Overloads Shared Sub Register(ByVal regKey As String)
-            Register(regKey, ID)
-        End Sub
-        Public Overloads Shared Sub Unregister(ByVal regKey As String)
-            Unregister(regKey, ID)
-        End Sub
-    End Class
+    ''' <summary>The categories the add-in's classes register in.</summary>
+    Public Module Categories
+        Public ReadOnly MxExtension As New ComponentCategory("F392533F-1C67-41E4-B0F8-4292DF100507")
+        Public ReadOnly MxCommands As New ComponentCategory("B7A1B1FE-61F2-4D63-9E2C-CE6C77F76D98")
+        Public ReadOnly MxDockableWindows As New ComponentCategory("D0C56BB1-432F-4476-9894-F2E60009548D")
+        Public ReadOnly GxDockableWindows As New ComponentCategory("57353FD2-B3A3-4690-BAC0-C2D8BD393BB0")
+        Public ReadOnly SxDockableWindows As New ComponentCategory("2857DEB0-3D60-4E3A-86D1-2818EF15FF22")
+        Public ReadOnly GMxDockableWindows As New ComponentCategory("8FC55D02-611A-4F5A-A55F-7F882DBCA781")
+    End Module
 
 End Namespace

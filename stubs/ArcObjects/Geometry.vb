@@ -49,31 +49,16 @@ Namespace ESRI.ArcGIS.Geometry
 
     Public Class PointClass
         Implements IPoint
-        Private m_x, m_y As Double
         Public Property X() As Double Implements IPoint.X
-            Get
-                Return m_x
-            End Get
-            Set(ByVal value As Double)
-                m_x = value
-            End Set
-        End Property
         Public Property Y() As Double Implements IPoint.Y
-            Get
-                Return m_y
-            End Get
-            Set(ByVal value As Double)
-                m_y = value
-            End Set
-        End Property
         Public Sub PutCoords(ByVal X As Double, ByVal Y As Double) Implements IPoint.PutCoords
-            m_x = X
-            m_y = Y
+            Me.X = X
+            Me.Y = Y
         End Sub
         Public ReadOnly Property Envelope() As IEnvelope Implements IGeometry.Envelope
             Get
                 Dim pEnv As New EnvelopeClass
-                pEnv.PutCoords(m_x, m_y, m_x, m_y)
+                pEnv.PutCoords(X, Y, X, Y)
                 Return pEnv
             End Get
         End Property
@@ -81,47 +66,18 @@ Namespace ESRI.ArcGIS.Geometry
 
     Public Class EnvelopeClass
         Implements IEnvelope
-        Private m_xMin, m_yMin, m_xMax, m_yMax As Double
         Public Property XMin() As Double Implements IEnvelope.XMin
-            Get
-                Return m_xMin
-            End Get
-            Set(ByVal value As Double)
-                m_xMin = value
-            End Set
-        End Property
         Public Property YMin() As Double Implements IEnvelope.YMin
-            Get
-                Return m_yMin
-            End Get
-            Set(ByVal value As Double)
-                m_yMin = value
-            End Set
-        End Property
         Public Property XMax() As Double Implements IEnvelope.XMax
-            Get
-                Return m_xMax
-            End Get
-            Set(ByVal value As Double)
-                m_xMax = value
-            End Set
-        End Property
         Public Property YMax() As Double Implements IEnvelope.YMax
-            Get
-                Return m_yMax
-            End Get
-            Set(ByVal value As Double)
-                m_yMax = value
-            End Set
-        End Property
         Public ReadOnly Property Width() As Double Implements IEnvelope.Width
             Get
-                Return m_xMax - m_xMin
+                Return XMax - XMin
             End Get
         End Property
         Public ReadOnly Property Height() As Double Implements IEnvelope.Height
             Get
-                Return m_yMax - m_yMin
+                Return YMax - YMin
             End Get
         End Property
         Private Function Corner(ByVal X As Double, ByVal Y As Double) As IPoint
@@ -131,24 +87,24 @@ Namespace ESRI.ArcGIS.Geometry
         End Function
         Public ReadOnly Property LowerLeft() As IPoint Implements IEnvelope.LowerLeft
             Get
-                Return Corner(m_xMin, m_yMin)
+                Return Corner(XMin, YMin)
             End Get
         End Property
         Public ReadOnly Property LowerRight() As IPoint Implements IEnvelope.LowerRight
             Get
-                Return Corner(m_xMax, m_yMin)
+                Return Corner(XMax, YMin)
             End Get
         End Property
         Public ReadOnly Property UpperLeft() As IPoint Implements IEnvelope.UpperLeft
             Get
-                Return Corner(m_xMin, m_yMax)
+                Return Corner(XMin, YMax)
             End Get
         End Property
         Public Sub PutCoords(ByVal XMin As Double, ByVal YMin As Double, ByVal XMax As Double, ByVal YMax As Double) Implements IEnvelope.PutCoords
-            m_xMin = XMin
-            m_yMin = YMin
-            m_xMax = XMax
-            m_yMax = YMax
+            Me.XMin = XMin
+            Me.YMin = YMin
+            Me.XMax = XMax
+            Me.YMax = YMax
         End Sub
         Public ReadOnly Property Envelope() As IEnvelope Implements IGeometry.Envelope
             Get
