@@ -44,6 +44,7 @@ Public Class ArcMapApplication
         For Each pType As Type In AddInTypes(GetType(IDockableWindowDef))
             Dim pDef As IDockableWindowDef = DirectCast(Activator.CreateInstance(pType), IDockableWindowDef)
             pDef.OnCreate(Me)
+            ' Taking the window's handle, as the host does to dock it, loads the control, so it hears the first NewDocument.
             Dim hWnd As Integer = pDef.ChildHWND
             DockableWindows.Add(New DockableWindow(pType.GUID, pDef, MainForm))
         Next
