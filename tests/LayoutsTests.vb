@@ -123,8 +123,8 @@ Public Class LayoutsTests
         Act("Book1", AddressOf m_window.mnuNewSection_Click)
         Act("Section1", AddressOf m_window.mnuSectionNewTemplate_Click)
         Assert.Equal({"Can't Add Template!"}, Act("Section1", AddressOf m_window.mnuSectionNewTemplate_Click))
-        Assert.Equal("Page Layouts|  Default Layout (Active)|  Page Layout 2|Map Series Layouts|  Series Template 1|Book Layouts|  Book 1|    Section 1|      Template 1", Tree())
-        Assert.Equal(9, Names(m_window.tvwLayouts.Nodes).Distinct().Count())
+        Assert.Equal("Page Layouts|  Default Layout (Active)|  Page Layout 2|Map Series Layouts|  Series Template 1|    Page 1|Book Layouts|  Book 1|    Section 1|      Template 1|        Page (1)", Tree())
+        Assert.Equal(11, Names(m_window.tvwLayouts.Nodes).Distinct().Count())
     End Sub
 
     <Fact>
@@ -150,6 +150,14 @@ Public Class LayoutsTests
         DirectCast(m_app.FindExtensionByCLSID(New UID With {.Value = "esriEditor.Editor"}), ESRI.ArcGIS.Editor.IEditor).StartEditing()
         Assert.Equal({"Stop Editing Session"}, Act("SeriesLayout1", AddressOf m_window.mnuSeriesTemplateActivate_Click))
         Assert.Equal("Default Layout (Active)", Node("PageLayout1").Text)
+    End Sub
+
+    <Fact>
+    Public Sub ABlankSeriesTemplateActivatesOnItsOnePage()
+        Act("SeriesLayouts", AddressOf m_window.mnuNewSeriesTemplate_Click)
+        Assert.Empty(Act("SeriesLayout1", AddressOf m_window.mnuSeriesTemplateActivate_Click))
+        Assert.Equal({"Series Template 1 (Active)", "SeriesLayout"}, {Node("SeriesLayout1").Text, m_window.ActiveNodeType})
+        Assert.True(Bold("SeriesLayout1Page1"))
     End Sub
 
     <Fact>
@@ -258,7 +266,7 @@ Public Class LayoutsTests
         Act("Section3", AddressOf m_window.mnuSectionPaste_Click)
         Assert.Equal({"Default Layout", "Edit"}, {Series.Name("SeriesLayout2"), Elements(Series.Copy("SeriesLayout2"))})
         Assert.Equal({"Atlas", "North;South;East"}, {Pages.Name("PageLayout2"), Elements(Pages.Copy("PageLayout2"))})
-        Assert.Equal("T1|A (6)|B (7)", String.Join("|", TreeText(m_window).Split(CChar(vbLf)).Skip(21).Select(Function(s) s.Trim())))
+        Assert.Equal("T1|A (6)|B (7)", String.Join("|", TreeText(m_window).Split(CChar(vbLf)).Skip(22).Select(Function(s) s.Trim())))
         Act("SeriesLayout1", AddressOf m_window.mnuSeriesTemplateCopy_Click)
         Assert.Equal({"Can't Add Template!"}, Act("SectionTemplate1", AddressOf m_window.mnuTemplatePaste_Click))
     End Sub

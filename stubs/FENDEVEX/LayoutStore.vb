@@ -90,7 +90,8 @@ Friend Module LayoutStore
         pList.Insert(If(lTarget > lIndex, lAt + 1, lAt), pItem)
     End Sub
 
-    ''' <summary>The page names of the layout's map series frame: its MapSeries role value, split at ";".</summary>
+    ''' <summary>The page names of the layout's map series frame: its MapSeries role value, split at ";".
+    ''' A layout with no map series frame is one page, so a template always has its default page 1.</summary>
     Public Function PageNames(ByVal pLayout As IPageLayout) As List(Of String)
         pLayout.Reset()
         Dim pElement As IElement = pLayout.Next
@@ -101,7 +102,7 @@ Friend Module LayoutStore
             End If
             pElement = pLayout.Next
         Loop
-        Return New List(Of String)
+        Return New List(Of String) From {"Page 1"}
     End Function
 
     Public Function PartialPageNames(ByVal pLayout As IPageLayout, ByVal lMax As Integer) As Collection
