@@ -97,7 +97,6 @@ Public Class ArcMapApplication
             pFile.Streams(ProgID(pExtension.GetType)) = pStream
         Next
         pFile.Write(sPath)
-        MxDocument.Dirty = False
     End Sub
 
     Public ReadOnly Property Document() As IDocument Implements IApplication.Document

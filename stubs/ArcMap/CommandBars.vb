@@ -29,12 +29,6 @@ Public Class CommandItem
         m_command = pCommand
     End Sub
 
-    Public ReadOnly Property Caption() As String Implements ICommandItem.Caption
-        Get
-            Return m_command.Caption
-        End Get
-    End Property
-
     Public Sub Execute() Implements ICommandItem.Execute
         m_command.OnClick()
     End Sub
@@ -57,12 +51,6 @@ Public Class CommandBar
             Strip.Items.Add(sCommand.Substring(sCommand.IndexOf(".") + 1), Nothing, Sub() pApp.MxDocument.CommandBars.Find(New UID With {.Value = sCommand}).Execute())
         Next
     End Sub
-
-    Public ReadOnly Property Caption() As String Implements ICommandItem.Caption
-        Get
-            Return Strip.Items(0).Text
-        End Get
-    End Property
 
     Public Sub Execute() Implements ICommandItem.Execute
     End Sub

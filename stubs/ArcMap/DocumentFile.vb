@@ -75,7 +75,7 @@ Public Class DocumentFile
     Private Shared Function ReadElement(ByVal pXml As XElement) As IElement
         Dim pElement As Element
         Select Case pXml.Name.LocalName
-            Case "MapFrame" : pElement = New MapFrame With {.Map = New Map}
+            Case "MapFrame" : pElement = New MapFrame
             Case "Text" : pElement = New TextElement With {.Text = If(pXml.@text, "")}
             Case "Group"
                 Dim pGroup As New GroupElement

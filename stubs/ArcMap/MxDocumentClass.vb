@@ -8,7 +8,6 @@ Public Class MxDocumentClass
     Private m_type As esriDocumentType
     Private ReadOnly m_commandBars As CommandBars
     Public Property Path As String = ""
-    Public Property Dirty As Boolean
     Public Property Map As New Map
 
     Public Event NewDocument() Implements IDocumentEvents_Event.NewDocument
@@ -27,7 +26,6 @@ Public Class MxDocumentClass
     Public Sub Reset(ByVal pPageLayout As IPageLayout, ByVal eType As esriDocumentType, ByVal sPath As String)
         m_type = eType
         Path = sPath
-        Dirty = False
         If pPageLayout IsNot m_pageLayout Then
             Map = New Map
             PageLayout = pPageLayout
@@ -80,11 +78,7 @@ Public Class MxDocumentClass
         End Get
     End Property
 
+    ''' <summary>The host stand-in keeps no unsaved-changes state: it never asks to save.</summary>
     Public Sub SetDirty() Implements IDocumentDirty.SetDirty
-        Dirty = True
     End Sub
-
-    Public Function IsDirty() As Boolean Implements IDocumentDirty.IsDirty
-        Return Dirty
-    End Function
 End Class

@@ -36,7 +36,6 @@ Namespace ESRI.ArcGIS.Carto
 
     Public Interface IMapFrame
         Inherits IElement
-        Property Map() As IMap
     End Interface
 
     Public Interface ITextElement
@@ -60,7 +59,6 @@ Namespace ESRI.ArcGIS.Carto
         Sub Reset()
         Function [Next]() As IElement
         Sub AddElement(ByVal Element As IElement, ByVal zorder As Integer)
-        Sub DeleteAllElements()
     End Interface
 
     Public Interface IPageLayout
@@ -69,7 +67,6 @@ Namespace ESRI.ArcGIS.Carto
 
     Public Interface IDocumentDirty
         Sub SetDirty()
-        Function IsDirty() As Boolean
     End Interface
 
     ''' <summary>What map frames, text and group elements share: a name, bounds and a custom property.</summary>
@@ -95,7 +92,6 @@ Namespace ESRI.ArcGIS.Carto
     Public Class MapFrame
         Inherits Element
         Implements IMapFrame
-        Public Property Map() As IMap Implements IMapFrame.Map
     End Class
 
     Public Class TextElement
@@ -169,10 +165,6 @@ Namespace ESRI.ArcGIS.Carto
             m_elements.Add(Element)
         End Sub
 
-        Public Sub DeleteAllElements() Implements IGraphicsContainer.DeleteAllElements
-            m_elements.Clear()
-        End Sub
-
         Public ReadOnly Property ScreenDisplay() As IScreenDisplay Implements IActiveView.ScreenDisplay
             Get
                 Return m_display
@@ -241,9 +233,6 @@ Namespace ESRI.ArcGIS.Carto
     End Class
 
     Public Interface IMap
-        Property Name() As String
-        ReadOnly Property LayerCount() As Integer
-        ReadOnly Property Layer(ByVal Index As Integer) As ILayer
         Sub AddLayer(ByVal Layer As ILayer)
     End Interface
 
@@ -251,21 +240,8 @@ Namespace ESRI.ArcGIS.Carto
     Public Class Map
         Implements IMap, IActiveViewEvents_Event
         Private ReadOnly m_layers As New List(Of ILayer)
-        Public Property Name() As String = "Layers" Implements IMap.Name
         Public Event ItemAdded(ByVal Item As Object) Implements IActiveViewEvents_Event.ItemAdded
         Public Event FocusMapChanged() Implements IActiveViewEvents_Event.FocusMapChanged
-
-        Public ReadOnly Property LayerCount() As Integer Implements IMap.LayerCount
-            Get
-                Return m_layers.Count
-            End Get
-        End Property
-
-        Public ReadOnly Property Layer(ByVal Index As Integer) As ILayer Implements IMap.Layer
-            Get
-                Return m_layers(Index)
-            End Get
-        End Property
 
         Public Sub AddLayer(ByVal Layer As ILayer) Implements IMap.AddLayer
             m_layers.Add(Layer)

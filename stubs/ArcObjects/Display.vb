@@ -99,7 +99,6 @@ Namespace ESRI.ArcGIS.Display
 
     ''' <summary>A shape drawn on the screen display, with the symbol it was drawn in.</summary>
     Public Class DrawnShape
-        Public Property Kind As String
         Public Property Geometry As IGeometry
         Public Property Symbol As ISymbol
     End Class
@@ -129,7 +128,7 @@ Namespace ESRI.ArcGIS.Display
         End Sub
 
         Private Sub Draw(ByVal sKind As String, ByVal Geometry As IGeometry)
-            Drawn.Add(New DrawnShape With {.Kind = sKind, .Geometry = Geometry, .Symbol = m_symbol})
+            Drawn.Add(New DrawnShape With {.Geometry = Geometry, .Symbol = m_symbol})
             Dim pEnv As IEnvelope = Geometry.Envelope
             Trace.WriteLine(String.Format("{0} ({1}, {2}) - ({3}, {4})", sKind, pEnv.XMin, pEnv.YMin, pEnv.XMax, pEnv.YMax), "ScreenDisplay")
         End Sub

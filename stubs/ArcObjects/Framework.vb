@@ -13,7 +13,6 @@ Namespace ESRI.ArcGIS.Framework
 
     Public Enum esriDockFlags
         esriDockShow = 0
-        esriDockFloat = 1
     End Enum
 
     Public Interface IStatusBar
@@ -21,7 +20,6 @@ Namespace ESRI.ArcGIS.Framework
     End Interface
 
     Public Interface ICommandItem
-        ReadOnly Property Caption() As String
         Sub Execute()
     End Interface
 

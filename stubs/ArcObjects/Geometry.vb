@@ -9,7 +9,6 @@ Namespace ESRI.ArcGIS.Geometry
     End Interface
 
     Public Interface IPoint
-        Inherits IGeometry
         Property X() As Double
         Property Y() As Double
         Sub PutCoords(ByVal X As Double, ByVal Y As Double)
@@ -55,13 +54,6 @@ Namespace ESRI.ArcGIS.Geometry
             Me.X = X
             Me.Y = Y
         End Sub
-        Public ReadOnly Property Envelope() As IEnvelope Implements IGeometry.Envelope
-            Get
-                Dim pEnv As New EnvelopeClass
-                pEnv.PutCoords(X, Y, X, Y)
-                Return pEnv
-            End Get
-        End Property
     End Class
 
     Public Class EnvelopeClass

@@ -123,14 +123,11 @@ Namespace ESRI.ArcGIS.esriSystem
     Public Interface ISet
         ReadOnly Property Count() As Integer
         Sub Add(ByVal unk As Object)
-        Sub Reset()
-        Function [Next]() As Object
     End Interface
 
     Public Class [Set]
         Implements ISet
         Private ReadOnly m_items As New List(Of Object)
-        Private m_cursor As Integer
 
         Public ReadOnly Property Count() As Integer Implements ISet.Count
             Get
@@ -141,16 +138,6 @@ Namespace ESRI.ArcGIS.esriSystem
         Public Sub Add(ByVal unk As Object) Implements ISet.Add
             If Not m_items.Contains(unk) Then m_items.Add(unk)
         End Sub
-
-        Public Sub Reset() Implements ISet.Reset
-            m_cursor = 0
-        End Sub
-
-        Public Function [Next]() As Object Implements ISet.Next
-            If m_cursor >= m_items.Count Then Return Nothing
-            m_cursor += 1
-            Return m_items(m_cursor - 1)
-        End Function
     End Class
 
 End Namespace
