@@ -236,15 +236,13 @@ Namespace ESRI.ArcGIS.Carto
         Sub AddLayer(ByVal Layer As ILayer)
     End Interface
 
-    ''' <summary>A map's layers; adding one raises ItemAdded.</summary>
+    ''' <summary>A map: adding a layer raises ItemAdded (nothing reads a map's layers back).</summary>
     Public Class Map
         Implements IMap, IActiveViewEvents_Event
-        Private ReadOnly m_layers As New List(Of ILayer)
         Public Event ItemAdded(ByVal Item As Object) Implements IActiveViewEvents_Event.ItemAdded
         Public Event FocusMapChanged() Implements IActiveViewEvents_Event.FocusMapChanged
 
         Public Sub AddLayer(ByVal Layer As ILayer) Implements IMap.AddLayer
-            m_layers.Add(Layer)
             RaiseEvent ItemAdded(Layer)
         End Sub
     End Class
