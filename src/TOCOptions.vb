@@ -32,10 +32,9 @@ Public Class TOCOptions
             g_bListPages = chkShowPages.Checked
             bRefresh = True
         End If
-        ' Text that is not numeric, or is zero or negative, is ignored and the previous maximum
-        ' stays. CInt rounds decimals, e.g. "3.7" gives 4 and "2.5" gives 2. A number beyond
-        ' Integer range passes IsNumeric but makes CInt throw.
-        If IsNumeric(txtMaxPages.Text) Then
+        ' Text that is not numeric, is zero or negative, or lies beyond Integer range, is ignored
+        ' and the previous maximum stays. CInt rounds decimals, e.g. "3.7" gives 4 and "2.5" gives 2.
+        If IsNumeric(txtMaxPages.Text) AndAlso Math.Abs(CDbl(txtMaxPages.Text)) < Integer.MaxValue Then
             iMaxPages = CInt(txtMaxPages.Text)
             If iMaxPages > 0 Then
                 If iMaxPages <> g_lListPagesMaximum Then
@@ -80,7 +79,7 @@ Public Class TOCOptions
             g_bListPages = chkShowPages.Checked
             bRefresh = True
         End If
-        If IsNumeric(txtMaxPages.Text) Then
+        If IsNumeric(txtMaxPages.Text) AndAlso Math.Abs(CDbl(txtMaxPages.Text)) < Integer.MaxValue Then
             iMaxPages = CInt(txtMaxPages.Text)
             If iMaxPages > 0 Then
                 If iMaxPages <> g_lListPagesMaximum Then

@@ -84,9 +84,10 @@ Partial Public Class TOCWindow
 
     ' During a drag-and-drop, the menu is not rebuilt and e.Cancel is left untouched.
     If m_bIsDragandDrop Then
+    ElseIf m_pCurrentNodeKey = "" OrElse tvwLayouts.Nodes.Find(m_pCurrentNodeKey, True).Length = 0 Then
+      ' No node has been clicked yet, or the last clicked node is gone: no menu opens.
+      e.Cancel = True
     Else
-      ' Find(...)(0) requires a node with m_pCurrentNodeKey to still exist. If none matches,
-      ' indexing the empty result throws.
       CurrentNodeName = tvwLayouts.Nodes.Find(m_pCurrentNodeKey, True)(0).Text
       CurrentNodeKey = m_pCurrentNodeKey
       CurrentNodeType = GetNodeType(m_pCurrentNodeKey)
@@ -237,19 +238,20 @@ Partial Public Class TOCWindow
     Dim pNode4 As TreeNode
     Dim pNode5 As TreeNode
     Dim pNode6 As TreeNode
+    Dim pRegularFont As New Font(tvwLayouts.Font, FontStyle.Regular)
 
     For Each pNode1 In tvwLayouts.Nodes
-      pNode1.NodeFont = New Font(tvwLayouts.Font, FontStyle.Regular)
+      pNode1.NodeFont = pRegularFont
       For Each pNode2 In pNode1.Nodes
-        pNode2.NodeFont = New Font(tvwLayouts.Font, FontStyle.Regular)
+        pNode2.NodeFont = pRegularFont
         For Each pNode3 In pNode2.Nodes
-          pNode3.NodeFont = New Font(tvwLayouts.Font, FontStyle.Regular)
+          pNode3.NodeFont = pRegularFont
           For Each pNode4 In pNode3.Nodes
-            pNode4.NodeFont = New Font(tvwLayouts.Font, FontStyle.Regular)
+            pNode4.NodeFont = pRegularFont
             For Each pNode5 In pNode4.Nodes
-              pNode5.NodeFont = New Font(tvwLayouts.Font, FontStyle.Regular)
+              pNode5.NodeFont = pRegularFont
               For Each pNode6 In pNode5.Nodes
-                pNode6.NodeFont = New Font(tvwLayouts.Font, FontStyle.Regular)
+                pNode6.NodeFont = pRegularFont
               Next
             Next
           Next
@@ -431,6 +433,7 @@ Partial Public Class TOCWindow
       frmOptions = New TOCOptions
     End If
     frmOptions.ShowDialog()
+    frmOptions.Dispose()
   End Sub
 
   Private Sub tsbtnRefreshTOC_Click(ByVal sender As Object, ByVal e As System.EventArgs)

@@ -226,7 +226,7 @@ Partial Public Class TOCWindow
           ' for it.
           If m_pAnchorManager.IsAnchorElement(childElement) Then isMLchildren = True
           If isMLchildren Then
-            m_pSelriNexElements.Add(pElement)
+            m_pSelriNexElements.Add(childElement)
             pElementProperties = childElement
             layname = pElementProperties.Name
             If Len(layname) <= 0 Then layname = "Unnamed Element"
@@ -305,14 +305,14 @@ Partial Public Class TOCWindow
       End If
 
       ' This catches anchors that matched no role above. Anchor groups that are series index, page
-      ' index or dynamic legend are skipped here because the later passes list them with "Anchor"
-      ' appended, and listing them here too would give a duplicate row.
+      ' index, dynamic legend or detail frame are skipped here because the later passes list them
+      ' with "Anchor" appended, and listing them here too would give a duplicate row.
       If m_pAnchorManager.IsAnchorElement(pElement) And Not isML Then
         If TypeOf pElement Is IGroupElement Then
           Dim pGroupElem As IGroupElement
           pGroupElem = pElement
-          ' VB's And evaluates all three manager calls even when an earlier one is already False.
-          If (Not m_pSeriesIndexManager.IsSeriesIndexElement(pGroupElem)) And (Not m_pPageIndexManager.IsPageIndexElement(pGroupElem)) And (Not m_pDynamicLegendManager.IsDynamicLegendElement(pGroupElem)) Then
+          ' VB's And evaluates all four manager calls even when an earlier one is already False.
+          If (Not m_pSeriesIndexManager.IsSeriesIndexElement(pGroupElem)) And (Not m_pPageIndexManager.IsPageIndexElement(pGroupElem)) And (Not m_pDynamicLegendManager.IsDynamicLegendElement(pGroupElem)) And (Not m_pDetailFrameManager.IsDetailFrameElement(pGroupElem)) Then
             isML = True
             If Len(mapFrameMLtype) <= 0 Then
               mapFrameMLtype = "Anchor"
@@ -687,6 +687,7 @@ Partial Public Class TOCWindow
         If m_pDynamicLegendManager.IsDynamicLegendElement(gElement) Then m_pDynamicLegendManager.RemoveDynamicLegendProperties(gElement)
         If m_pDetailFrameManager.IsDetailFrameElement(gElement) Then m_pDetailFrameManager.RemoveDetailFrameProperties(gElement)
       End If
+      If m_pAnchorManager.IsAnchorElement(pElement) Then m_pAnchorManager.RemoveAnchorProperties(pElement)
 
     Next
     ' The list is rebuilt so that elements which no longer carry any role drop out of it, and the

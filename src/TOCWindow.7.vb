@@ -196,14 +196,16 @@ Partial Public Class TOCWindow
             Case "$$MAX"
                 sPage = ""
                 ' The "$$MAX" node has no page number of its own, so the user types one; the
-                ' prompt starts at the list maximum. A blank or non-numeric answer cancels.
+                ' prompt starts at the list maximum. A blank or non-numeric answer, or a number below 1
+                ' or beyond Integer range, cancels.
                 sPage = InputBox("Enter Page Number", "Display Page", g_lListPagesMaximum)
                 sPage = VB.Trim(sPage)
                 If sPage = "" Then Exit Sub
-                If IsNumeric(sPage) = False Then
+                If IsNumeric(sPage) = False OrElse Math.Abs(CDbl(sPage)) >= Integer.MaxValue Then
                     Exit Sub
                 End If
                 lPage = CInt(sPage)
+                If lPage < 1 Then Exit Sub
             Case Else
                 lPage = CInt(Replace(m_pCurrentNode.Name, sLayoutName & "Page", ""))
         End Select

@@ -70,16 +70,17 @@ Partial Public Class TOCWindow
 
             sInput = ""
             ' The "..." node stands for pages beyond the listed maximum, so the number is asked
-            ' for. The input box defaults to that maximum. Cancel, blank or non-numeric input
-            ' leaves everything unchanged.
+            ' for. The input box defaults to that maximum. Cancel, blank or non-numeric input, or a
+            ' number below 1 or beyond Integer range, leaves everything unchanged.
             sInput = InputBox("Enter Page Number", "Display Page", g_lListPagesMaximum)
             sInput = Trim(sInput)
 
             If sInput = "" Then Exit Sub
 
-            If IsNumeric(sInput) = False Then Exit Sub
+            If IsNumeric(sInput) = False OrElse Math.Abs(CDbl(sInput)) >= Integer.MaxValue Then Exit Sub
 
             lPageNumber = CInt(sInput)
+            If lPageNumber < 1 Then Exit Sub
 
         Else
             lPageNumber = CInt(Replace(m_pCurrentNode.Name, pSectionName & "Page", ""))
@@ -299,7 +300,7 @@ Partial Public Class TOCWindow
                                     tvwLayouts.Nodes.Find(pSeriesLayoutKey, True)(0).Nodes.Add(pSeriesLayoutKey & "Page$$MAX", "...", 9, 9)
                                     tvwLayouts.Nodes.Find(pSeriesLayoutKey & "Page$$MAX", True)(0).ContextMenuStrip = Me.mnuTreeViewContextMenu
 
-                                    If pPageNo >= g_lListPagesMaximum And g_pActiveNodeKey = pSeriesLayoutKey Then
+                                    If pPageNo > g_lListPagesMaximum And g_pActiveNodeKey = pSeriesLayoutKey Then
                                         pNode = tvwLayouts.Nodes.Find(pSeriesLayoutKey & "Page$$MAX", True)(0)
                                         pNode.NodeFont = New System.Drawing.Font(Me.tvwLayouts.Font, System.Drawing.FontStyle.Bold)
                                         pNode.Text = pNode.Text
@@ -411,7 +412,7 @@ NextLayoutKey:
                                             tvwLayouts.Nodes.Find(pTemplateKey, True)(0).Nodes.Add(pTemplateKey & "Page$$MAX", "...", 10, 10)
                                             tvwLayouts.Nodes.Find(pTemplateKey & "Page$$MAX", True)(0).ContextMenuStrip = Me.mnuTreeViewContextMenu
 
-                                            If pPageNo >= g_lListPagesMaximum And g_pActiveNodeKey = pTemplateKey Then
+                                            If pPageNo > g_lListPagesMaximum And g_pActiveNodeKey = pTemplateKey Then
                                                 pNode = tvwLayouts.Nodes.Find(pTemplateKey & "Page$$MAX", True)(0)
                                                 pNode.NodeFont = New System.Drawing.Font(Me.tvwLayouts.Font, System.Drawing.FontStyle.Bold)
                                                 pNode.Text = pNode.Text

@@ -86,9 +86,9 @@ Partial Public Class TOCWindow
                             If k >= g_lListPagesMaximum Then
                                 tvwLayouts.Nodes.Find(SeriesKey, True).GetValue(0).Nodes.Add(SeriesKey & "Page" & "$$MAX", "...", 9, 9)
                                 tvwLayouts.Nodes.Find(SeriesKey & "Page" & "$$MAX", True).GetValue(0).ContextMenuStrip = Me.mnuTreeViewContextMenu
-                                ' The "..." node is bolded when the default page lies at or
-                                ' beyond the listing limit.
-                                If p >= g_lListPagesMaximum And g_pActiveNodeKey = SeriesKey Then
+                                ' The "..." node is bolded when the default page lies beyond
+                                ' the listing limit.
+                                If p > g_lListPagesMaximum And g_pActiveNodeKey = SeriesKey Then
                                     pSeriesLayoutNode = tvwLayouts.Nodes.Find(SeriesKey & "Page" & "$$MAX", True).GetValue(0)
                                     pSeriesLayoutNode.NodeFont = New System.Drawing.Font(tvwLayouts.Font, FontStyle.Bold)
                                     pSeriesLayoutNode.Text = pSeriesLayoutNode.Text
@@ -178,7 +178,7 @@ Partial Public Class TOCWindow
                                     If k >= g_lListPagesMaximum Then
                                         tvwLayouts.Nodes.Find(TemplateKey, True).GetValue(0).Nodes.Add(TemplateKey & "Page" & "$$MAX", "...", 10, 10)
                                         tvwLayouts.Nodes.Find(TemplateKey & "Page" & "$$MAX", True).GetValue(0).ContextMenuStrip = Me.mnuTreeViewContextMenu
-                                        If p >= g_lListPagesMaximum And g_pActiveNodeKey = TemplateKey Then
+                                        If p > g_lListPagesMaximum And g_pActiveNodeKey = TemplateKey Then
                                             pSeriesLayoutNode = tvwLayouts.Nodes.Find(TemplateKey & "Page" & "$$MAX", True).GetValue(0)
                                             pSeriesLayoutNode.NodeFont = New System.Drawing.Font(tvwLayouts.Font, FontStyle.Bold)
                                             pSeriesLayoutNode.Text = pSeriesLayoutNode.Text
@@ -223,7 +223,7 @@ Partial Public Class TOCWindow
             m_pCopyFromSeriesTemplateLayout = ""
             m_pCopyFromSectionTemplateLayout = ""
         Else
-            pSeriesLayoutNode = tvwLayouts.Nodes.Item(1)
+            pSeriesLayoutNode = Nothing
             tvwLayouts.SelectedNode = pSeriesLayoutNode
             ' With an empty tree, the active and current names, keys and types are all reset
             ' to empty strings.

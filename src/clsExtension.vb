@@ -162,6 +162,9 @@ Partial Public Class clsExtension
 
 
     Private Sub IPersistVariant_Load(ByVal Stream As ESRI.ArcGIS.esriSystem.IVariantStream) Implements ESRI.ArcGIS.esriSystem.IPersistVariant.Load
+        Dim pDoc As IDocument = m_application.Document
+        ' Save writes nothing for a template, so there is nothing to read and the settings stay.
+        If pDoc.Type <> esriDocumentType.esriDocumentTypeDocument Then Exit Sub
         Dim nInt As Integer = Stream.Read()
         ' Version numbers above 3 are not understood, so nothing further is read and the current
         ' settings stay as they are.

@@ -248,6 +248,10 @@ Public Class LayoutsTests
             End If
         Next
         m_app.MainForm.Close()
+        Dim pOpening As New System.ComponentModel.CancelEventArgs
+        GetType(TOCWindow).GetField("m_pCurrentNodeKey", BindingFlags.NonPublic Or BindingFlags.Instance).SetValue(m_window, "PageLayout9")
+        m_window.TreeViewContextMenu_Opening(pMenu, pOpening)
+        Assert.True(pOpening.Cancel)
         Assert.Equal({"New Page Layout,Paste,Hide/Show Series and Book Pages,Show Layout Manager Toolbar...", "Activate,Rename...,Order,Copy,Paste,Remove...", "Activate,Rename...,Order,Copy,Paste,Remove...", "Activate,Rename...,Order,Copy,Paste,Remove...", "New Section,Rename...,Order,Remove...",
                       "New Template *,Rename...,Order,Paste*,Remove Section...,Section Properties...,* Pro License Required For Multiple Templates", "Activate,Rename...,Order,Copy,Paste*,Remove...,* Pro License Required For Multiple Templates", "Display Page"}, pShown)
     End Sub

@@ -84,11 +84,11 @@ Public Class OptionsLicenceTests
     End Sub
 
     <Fact>
-    Public Sub OptionsIgnoreANonNumericOrNonPositiveMaximum()
+    Public Sub OptionsIgnoreANonNumericNonPositiveOrTooLargeMaximum()
         Dim pWindow As TOCWindow = Window(HostWithSeries())
         Dim pNode As TreeNode = pWindow.tvwLayouts.Nodes(0)
         WithOptions(pWindow, Sub(pForm)
-                                 For Each sText As String In {"abc", "0", "-3"}
+                                 For Each sText As String In {"abc", "0", "-3", "3000000000"}
                                      Member(Of TextBox)(pForm, "txtMaxPages").Text = sText
                                      Member(Of Button)(pForm, "btnApply").PerformClick()
                                  Next

@@ -92,6 +92,8 @@ Public Class StartTests
         Dim pRoot As XElement = XDocument.Load(sPath).Root
         Assert.Equal("Template", pRoot.@type)
         Assert.Empty(pRoot.Descendants("Value"))
+        Assert.Empty(TestHost.Answer(DialogResult.OK, Sub() pApp.OpenDocument(sPath)))
+        Assert.Equal("Page Layouts" & vbLf & "  Default Layout (Active)" & vbLf & "Map Series Layouts" & vbLf & "Book Layouts", TestHost.TreeText(TestHost.Window(pApp)))
         File.Delete(sPath)
     End Sub
 

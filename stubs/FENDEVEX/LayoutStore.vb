@@ -167,6 +167,8 @@ Public Class FENDEVEXLayoutsExtension
 
     Public Sub Load(ByVal Stream As IVariantStream) Implements IPersistVariant.Load
         LayoutStore.Clear()
+        Dim pApp As IApplication = New AppRef
+        If pApp.Document.Type = esriDocumentType.esriDocumentTypeTemplate Then Exit Sub
         Stream.Read()
         For Each pList As List(Of StoredLayout) In LayoutStore.AllLists()
             Dim lCount As Integer = CInt(Stream.Read())

@@ -146,6 +146,9 @@ Namespace FENDEVEXAnchor
         Public Function IsAnchorElement(ByVal Element As IElement) As Boolean
             Return Roles.HasRole(Element, "Anchor")
         End Function
+        Public Sub RemoveAnchorProperties(ByVal Element As IElement)
+            Roles.RemoveRole(Element, "Anchor")
+        End Sub
     End Class
     Public Class AnchorPropertyPage
     End Class
