@@ -196,8 +196,8 @@ Partial Public Class TOCWindow
             Case "$$MAX"
                 sPage = ""
                 ' The "$$MAX" node has no page number of its own, so the user types one; the
-                ' prompt starts at the list maximum. A blank or non-numeric answer, or a number below 1
-                ' or beyond Integer range, cancels.
+                ' prompt starts at the list maximum. A blank or non-numeric answer, or a number
+                ' below 1 or beyond Integer range, cancels.
                 sPage = InputBox("Enter Page Number", "Display Page", g_lListPagesMaximum)
                 sPage = VB.Trim(sPage)
                 If sPage = "" Then Exit Sub
