@@ -149,17 +149,17 @@ Public Class ElementsTests
     Public Sub ButtonsFollowTheSelectionAndAWrongSelectionIsTold()
         Dim pWindow As TOCWindow = Nothing
         AtlasPanel(pWindow)
-        Dim pButtons As Func(Of Boolean()) = Function() {pWindow.ButtonEditProperties.Enabled, pWindow.ButtonFlash.Enabled, pWindow.ButtonDeletePropertiess.Enabled}
+        Dim pEnabled As Func(Of Boolean()) = Function() {pWindow.ButtonEditProperties.Enabled, pWindow.ButtonFlash.Enabled, pWindow.ButtonDeletePropertiess.Enabled}
         SelectRows(pWindow, 0)
-        Assert.Equal({True, True, True}, pButtons())
+        Assert.Equal({True, True, True}, pEnabled())
         SelectRows(pWindow, 0, 1)
-        Assert.Equal({False, False, True}, pButtons())
+        Assert.Equal({False, False, True}, pEnabled())
         Assert.Equal({"Select One Element!", "Select One Element!"}, Answer(DialogResult.OK, Sub()
                                                                                                  Handler(pWindow, "ButtonEditProperties_Click")
                                                                                                  Handler(pWindow, "ButtonFlash_Click")
                                                                                              End Sub))
         SelectRows(pWindow)
-        Assert.Equal({False, False, False}, pButtons())
+        Assert.Equal({False, False, False}, pEnabled())
         Assert.Equal({"Nothing Selected!"}, Answer(DialogResult.OK, Sub() Handler(pWindow, "ButtonDeletePropertiess_Click")))
     End Sub
 

@@ -6,7 +6,7 @@ Imports FENDEVEXSeriesLayouts
 Imports FENDEVEXBookLayouts
 
 ''' <summary>
-''' The Layouts window's tree jobs: the tree, new, activate, rename, move, copy and paste, remove,
+''' The Layouts window's tree and its actions: the tree, new, activate, rename, move, copy and paste, remove,
 ''' drag and drop, default pages and hide/show pages, each through the window's own handlers on the
 ''' window the host stand-in creates.
 ''' </summary>

@@ -3,7 +3,7 @@ Imports System.Reflection
 Imports System.Runtime.InteropServices
 Imports Microsoft.Win32
 
-''' <summary>Options dialog, licence level, automation class and COM registration (jobs 12, 17, 18, 19).</summary>
+''' <summary>Options dialog, licence level, automation class and COM registration.</summary>
 Public Class OptionsLicenceTests
 
     Private Const RegistrationKey As String = "Software\SelriNex\SelriNexLayoutManager"

@@ -3,7 +3,7 @@ Imports System.Xml.Linq
 Imports ESRI.ArcGIS.Carto
 Imports ESRI.ArcGIS.esriSystem
 
-''' <summary>Start, command, new/save/open document, settings load, recovery and pasted layers (DESIGN jobs 1-3, 15, 16, 20).</summary>
+''' <summary>Start, command, new/save/open document, settings load, recovery and pasted layers.</summary>
 Public Class StartTests
 
     Private Shared Function TempFile(ByVal sExtension As String) As String

@@ -62,7 +62,7 @@ Public Module TestHost
                            End Sub, pAction)
     End Function
 
-    ''' <summary>A private member of the window (a menu item, a handler's control), as the designer named it.</summary>
+    ''' <summary>A private field of the window or a dialog (a menu item, a control, a layout manager), by its declared name.</summary>
     Public Function Member(Of T)(ByVal pObject As Object, ByVal sName As String) As T
         Dim pField As FieldInfo = pObject.GetType.GetField("_" & sName, BindingFlags.NonPublic Or BindingFlags.Instance)
         If pField Is Nothing Then pField = pObject.GetType.GetField(sName, BindingFlags.NonPublic Or BindingFlags.Instance)

@@ -39,7 +39,7 @@ Public Class ArcMapApplication
         For Each pType As Type In AddInTypes(GetType(IExtension))
             Dim pExtension As IExtension = DirectCast(Activator.CreateInstance(pType), IExtension)
             Extensions.Add(pExtension)
-            pExtension.Startup(CObj(Me))
+            pExtension.Startup(Me)
         Next
         For Each pType As Type In AddInTypes(GetType(IDockableWindowDef))
             Dim pDef As IDockableWindowDef = DirectCast(Activator.CreateInstance(pType), IDockableWindowDef)

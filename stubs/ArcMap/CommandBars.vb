@@ -46,8 +46,7 @@ Public Class CommandBar
         ProgID = sProgID
         Items = pToolbar.Items
         Strip.Items.Add(New ToolStripLabel(pToolbar.Caption))
-        For Each sItem As String In pToolbar.Items
-            Dim sCommand As String = sItem
+        For Each sCommand As String In pToolbar.Items
             Strip.Items.Add(sCommand.Substring(sCommand.IndexOf(".") + 1), Nothing, Sub() pApp.MxDocument.CommandBars.Find(New UID With {.Value = sCommand}).Execute())
         Next
     End Sub

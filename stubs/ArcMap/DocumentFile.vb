@@ -62,11 +62,11 @@ Public Class DocumentFile
         Return New XElement("Value", New XAttribute("type", pValue.GetType.Name), Convert.ToString(pValue, CultureInfo.InvariantCulture))
     End Function
 
-    Private Shared Function ReadLayout(ByVal pLayout As XElement) As PageLayout
+    Private Shared Function ReadLayout(ByVal pXml As XElement) As PageLayout
         Dim pPageLayout As New PageLayout
-        If pLayout.@width IsNot Nothing Then pPageLayout.Width = Number(pLayout.@width)
-        If pLayout.@height IsNot Nothing Then pPageLayout.Height = Number(pLayout.@height)
-        For Each pElement As XElement In pLayout.Elements
+        If pXml.@width IsNot Nothing Then pPageLayout.Width = Number(pXml.@width)
+        If pXml.@height IsNot Nothing Then pPageLayout.Height = Number(pXml.@height)
+        For Each pElement As XElement In pXml.Elements
             pPageLayout.AddElement(ReadElement(pElement), 0)
         Next
         Return pPageLayout

@@ -65,8 +65,7 @@ Public Class MainForm
     ''' </summary>
     Public Sub AddCommands()
         For Each pCommand As BaseCommand In m_app.Commands.Where(Function(c) Not m_app.Toolbars.Any(Function(t) t.Items.Contains(ArcMapApplication.ProgID(c.GetType))))
-            Dim pThis As BaseCommand = pCommand
-            Dim pButton As New ToolStripButton(pCommand.Caption, pCommand.Bitmap, Sub() pThis.OnClick()) With {.Tag = pCommand, .ToolTipText = pCommand.Tooltip, .DisplayStyle = ToolStripItemDisplayStyle.ImageAndText}
+            Dim pButton As New ToolStripButton(pCommand.Caption, pCommand.Bitmap, Sub() pCommand.OnClick()) With {.Tag = pCommand, .ToolTipText = pCommand.Tooltip, .DisplayStyle = ToolStripItemDisplayStyle.ImageAndText}
             m_commandStrip.Items.Add(pButton)
         Next
         For Each pBar As CommandBar In m_app.Toolbars

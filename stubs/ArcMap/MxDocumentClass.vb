@@ -3,7 +3,6 @@
 Public Class MxDocumentClass
     Implements MxDocument, IDocumentDirty
 
-    Private ReadOnly m_app As ArcMapApplication
     Private m_pageLayout As IPageLayout
     Private m_type As esriDocumentType
     Private ReadOnly m_commandBars As CommandBars
@@ -18,7 +17,6 @@ Public Class MxDocumentClass
     Public Event PageLayoutReplaced As EventHandler
 
     Public Sub New(ByVal pApp As ArcMapApplication)
-        m_app = pApp
         m_commandBars = New CommandBars(pApp)
         m_pageLayout = New PageLayout
     End Sub

@@ -40,8 +40,8 @@ Friend Module LayoutStore
     End Function
 
     Public Function CopyOf(ByVal pLayout As IPageLayout) As IPageLayout
-        Dim pCopy As IObjectCopy = New ObjectCopy
-        Return DirectCast(pCopy.Copy(pLayout), IPageLayout)
+        Dim pObjectCopy As IObjectCopy = New ObjectCopy
+        Return DirectCast(pObjectCopy.Copy(pLayout), IPageLayout)
     End Function
 
     ''' <summary>The entry with this key; an unknown key throws.</summary>
@@ -78,9 +78,9 @@ Friend Module LayoutStore
         Dim lIndex As Integer = pSiblings.IndexOf(pItem)
         Dim lTarget As Integer
         Select Case lMove
-            Case 0 : lTarget = Math.Max(lIndex - 1, 0)
-            Case 1 : lTarget = Math.Min(lIndex + 1, pSiblings.Count - 1)
-            Case 2 : lTarget = 0
+            Case FENDEVEXLayoutListManager.FENDEVEX_Move.FENDEVEX_Move_Up : lTarget = Math.Max(lIndex - 1, 0)
+            Case FENDEVEXLayoutListManager.FENDEVEX_Move.FENDEVEX_Move_Down : lTarget = Math.Min(lIndex + 1, pSiblings.Count - 1)
+            Case FENDEVEXLayoutListManager.FENDEVEX_Move.FENDEVEX_Move_Top : lTarget = 0
             Case Else : lTarget = pSiblings.Count - 1
         End Select
         If lTarget = lIndex Then Exit Sub
