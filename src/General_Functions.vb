@@ -41,7 +41,6 @@ Module General_Functions
 		'Made:      7-3-2005
 		'
 		
-		Dim clrSource As ESRI.ArcGIS.Display.IColor
 		Dim pflSimpleFillSymbol As ESRI.ArcGIS.Display.ISimpleFillSymbol
 		Dim plnOutline As ESRI.ArcGIS.Display.ISimpleLineSymbol
 		Dim pclrRGBSource As ESRI.ArcGIS.Display.IRgbColor
@@ -52,7 +51,6 @@ Module General_Functions
 		pclrRGBSource.Green = G
 		pclrRGBSource.Blue = B
 		
-		clrSource = pclrRGBSource
 		'
 		plnOutline = New ESRI.ArcGIS.Display.SimpleLineSymbol
 		plnOutline.Color = pclrRGBSource
@@ -76,7 +74,6 @@ Module General_Functions
 		'Made:      7-25-2005
 		'
 		
-		Dim clrSource As ESRI.ArcGIS.Display.IColor
 		Dim pflSimpleFillSymbol As ESRI.ArcGIS.Display.ISimpleFillSymbol
 		Dim plnOutline As ESRI.ArcGIS.Display.ISimpleLineSymbol
 		Dim pclrRGBSource As ESRI.ArcGIS.Display.IRgbColor
@@ -87,7 +84,6 @@ Module General_Functions
 		pclrRGBSource.Green = G
 		pclrRGBSource.Blue = B
 		
-		clrSource = pclrRGBSource
 		'
 		plnOutline = New ESRI.ArcGIS.Display.SimpleLineSymbol
 		plnOutline.Color = pclrRGBSource
@@ -141,7 +137,6 @@ Module General_Functions
 		'Made:      7-2-2005
 		'
 		
-		Dim clrSource As ESRI.ArcGIS.Display.IColor
 		Dim pptSimpleMarkerSymbol As ESRI.ArcGIS.Display.ISimpleMarkerSymbol
 		Dim pclrRGBSource As ESRI.ArcGIS.Display.IRgbColor
 		
@@ -151,11 +146,9 @@ Module General_Functions
 		pclrRGBSource.Green = G
 		pclrRGBSource.Blue = B
 		
-		clrSource = pclrRGBSource
-
 		'
 		pptSimpleMarkerSymbol = New ESRI.ArcGIS.Display.SimpleMarkerSymbol
-		pptSimpleMarkerSymbol.Color = clrSource
+		pptSimpleMarkerSymbol.Color = pclrRGBSource
 		pptSimpleMarkerSymbol.Style = ESRI.ArcGIS.Display.esriSimpleMarkerStyle.esriSMSCircle
 		pptSimpleMarkerSymbol.Size = Size
 		

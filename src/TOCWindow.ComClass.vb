@@ -8,8 +8,8 @@ Imports System.Runtime.InteropServices
 Imports ESRI.ArcGIS.Carto
 
 ''' <summary>
-''' Class, interface and event GUIDs identify the COM class; changing them breaks existing
-''' registrations.
+''' Class, interface and event GUIDs identify the COM class (on TOCWindow in TOCWindow.vb);
+''' changing them breaks existing registrations.
 ''' </summary>
 Partial Public Class TOCWindow
     Implements IDockableWindowDef

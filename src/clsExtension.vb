@@ -165,28 +165,28 @@ Partial Public Class clsExtension
         Dim pDoc As IDocument = m_application.Document
         ' Save writes nothing for a template, so there is nothing to read and the settings stay.
         If pDoc.Type <> esriDocumentType.esriDocumentTypeDocument Then Exit Sub
-        Dim nInt As Integer = Stream.Read()
+        Dim nVersion As Integer = Stream.Read()
         ' Version numbers above 3 are not understood, so nothing further is read and the current
         ' settings stay as they are.
-        If nInt > 3 Then Exit Sub
+        If nVersion > 3 Then Exit Sub
 
         ' Reads must follow the exact order Save writes: version, active node key, list pages,
         ' maximum, single-click, simplified TOC.
         g_pActiveNodeKey = Stream.Read()
 
-        If nInt = 1 Then
+        If nVersion = 1 Then
             g_bListPages = False
             g_lListPagesMaximum = 500
             g_bActivateOnSingleClick = False
             g_bUseSimplifiedTOC = False
-        ElseIf nInt = 2 Then 'Backwards compatibility for old Layouts MXDs
+        ElseIf nVersion = 2 Then 'Backwards compatibility for old Layouts MXDs
             g_bListPages = Stream.Read()
             g_lListPagesMaximum = Stream.Read()
             ' A stored maximum of 0 is replaced by 500, the same default version 1 gets.
             If g_lListPagesMaximum = 0 Then g_lListPagesMaximum = 500
             g_bActivateOnSingleClick = False
             g_bUseSimplifiedTOC = False
-        ElseIf nInt >= 3 Then 'Backwards compatibility for old Layouts MXDs
+        ElseIf nVersion >= 3 Then 'Backwards compatibility for old Layouts MXDs
             g_bListPages = Stream.Read()
             g_lListPagesMaximum = Stream.Read()
             If g_lListPagesMaximum = 0 Then g_lListPagesMaximum = 500
