@@ -70,8 +70,8 @@ Partial Public Class TOCWindow
                 m_pSelriNexElements = Nothing
                 DataGridElementList.Rows.Clear()
             End If
-            Dim sesame As IMouseCursor
-            sesame = New MouseCursor
+            Dim pMouseCursor As IMouseCursor
+            pMouseCursor = New MouseCursor
             Dim node As System.Windows.Forms.TreeNode
             ' Find searches the whole tree, and indexing the result with (0) requires the active
             ' key to exist as a node, otherwise it throws.
@@ -79,22 +79,22 @@ Partial Public Class TOCWindow
             ' The parent node's name tells which manager stores the active layout, so each branch
             ' writes it back through that manager before another one is activated.
             If node.Parent.Name = "PageLayouts" Then
-                sesame.SetCursor(2)
+                pMouseCursor.SetCursor(2)
                 m_application.StatusBar.Message(0) = "Saving Current Layout..."
                 ' This save must run before Activate on the next layout, because once the document
                 ' shows the new layout the edits to the old one are no longer in it.
                 m_FENDEVEXPageLayoutManager.Update(g_pActiveNodeKey)
             ElseIf node.Parent.Name = "SeriesLayouts" Then
-                sesame.SetCursor(2)
+                pMouseCursor.SetCursor(2)
                 m_application.StatusBar.Message(0) = "Saving Current Series Template..."
                 m_FENDEVEXSeriesLayoutManager.Update(g_pActiveNodeKey)
             Else
-                sesame.SetCursor(2)
+                pMouseCursor.SetCursor(2)
                 m_application.StatusBar.Message(0) = "Saving Current Section Template..."
                 m_FENDEVEXBookLayoutManager.UpdateTemplate(g_pActiveNodeKey)
             End If
             'Marks old Active Node the NOT Active Font
-            sesame.SetCursor(2)
+            pMouseCursor.SetCursor(2)
             m_application.StatusBar.Message(0) = "Activating Layout..."
             ' The old active node loses its bold font and " (Active)" suffix before the new node
             ' gets them, so only one node ever carries the marker.

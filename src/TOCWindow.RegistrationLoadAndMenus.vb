@@ -164,7 +164,7 @@ Partial Public Class TOCWindow
         m_pSelriNexElements = Nothing
     End Sub
 
-    Private Sub frmTOCTab_Load(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles MyBase.Load
+    Private Sub TOCWindow_Load(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles MyBase.Load
         m_FENDEVEXPageLayoutManager = New FENDEVEXPageLayouts.FENDEVEXPageLayoutManager
         m_FENDEVEXSeriesLayoutManager = New FENDEVEXSeriesLayouts.FENDEVEXSeriesLayoutManager
         m_FENDEVEXBookLayoutManager = New FENDEVEXBookLayouts.FENDEVEXBookLayoutManager
@@ -205,8 +205,8 @@ Partial Public Class TOCWindow
     Public Sub mnuActivateTemplate_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
 
         Dim lActivePage As Integer
-        Dim mcTemp As ESRI.ArcGIS.Framework.IMouseCursor
-        Dim pNodeMAXPage() As TreeNode
+        Dim pMouseCursor As ESRI.ArcGIS.Framework.IMouseCursor
+        Dim pPageNodes() As TreeNode
         Dim pNodeActivePage As TreeNode
         Dim pNode As TreeNode
 
@@ -236,7 +236,7 @@ Partial Public Class TOCWindow
             DataGridElementList.Rows.Clear()
         End If
 
-        mcTemp = New ESRI.ArcGIS.Framework.MouseCursorClass
+        pMouseCursor = New ESRI.ArcGIS.Framework.MouseCursorClass
 
 
         ' Find searches every level and throws if no node carries the active key, so the tree must
@@ -247,22 +247,22 @@ Partial Public Class TOCWindow
         ' "PageLayouts" or "SeriesLayouts" is saved as a book template. A top-level active node
         ' has no parent and would throw here.
         If pNode.Parent.Name = "PageLayouts" Then
-            mcTemp.SetCursor(2)
+            pMouseCursor.SetCursor(2)
             m_application.StatusBar.Message(0) = "Saving Current Layout..."
             ' The outgoing layout is saved before the new template is activated below.
             m_FENDEVEXPageLayoutManager.Update(g_pActiveNodeKey)
         ElseIf pNode.Parent.Name = "SeriesLayouts" Then
-            mcTemp.SetCursor(2)
+            pMouseCursor.SetCursor(2)
             m_application.StatusBar.Message(0) = "Saving Current Series Template..."
             m_FENDEVEXSeriesLayoutManager.Update(g_pActiveNodeKey)
         Else
-            mcTemp.SetCursor(2)
+            pMouseCursor.SetCursor(2)
             m_application.StatusBar.Message(0) = "Saving Current Section Template..."
             m_FENDEVEXBookLayoutManager.UpdateTemplate(g_pActiveNodeKey)
         End If
 
 
-        mcTemp.SetCursor(2)
+        pMouseCursor.SetCursor(2)
         m_application.StatusBar.Message(0) = "Activating Section Template..."
 
         UnboldAllNodes()
@@ -282,8 +282,8 @@ Partial Public Class TOCWindow
             ' maximum of 500 and a default page of 612, that node is bolded instead of a page
             ' node.
             If lActivePage > g_lListPagesMaximum Then
-                pNodeMAXPage = tvwLayouts.Nodes.Find(m_pCurrentNode.Name & "Page$$MAX", True)
-                If pNodeMAXPage.Length > 0 Then
+                pPageNodes = tvwLayouts.Nodes.Find(m_pCurrentNode.Name & "Page$$MAX", True)
+                If pPageNodes.Length > 0 Then
                     pNodeActivePage = tvwLayouts.Nodes.Find(m_pCurrentNode.Name & "Page$$MAX", True)(0)
                     pNodeActivePage.NodeFont = New Drawing.Font(tvwLayouts.Font, FontStyle.Bold)
                     ' Reassigning the same text makes the TreeView re-measure the node, so the
@@ -291,8 +291,8 @@ Partial Public Class TOCWindow
                     pNodeActivePage.Text = pNodeActivePage.Text
                 End If
             Else
-                pNodeMAXPage = tvwLayouts.Nodes.Find(m_pCurrentNode.Name & "Page" & lActivePage, True)
-                If pNodeMAXPage.Length > 0 Then
+                pPageNodes = tvwLayouts.Nodes.Find(m_pCurrentNode.Name & "Page" & lActivePage, True)
+                If pPageNodes.Length > 0 Then
                     pNodeActivePage = tvwLayouts.Nodes.Find(m_pCurrentNode.Name & "Page" & lActivePage, True)(0)
                     pNodeActivePage.NodeFont = New Drawing.Font(tvwLayouts.Font, FontStyle.Bold)
                     pNodeActivePage.Text = pNodeActivePage.Text

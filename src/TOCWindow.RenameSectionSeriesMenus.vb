@@ -136,7 +136,7 @@ Partial Public Class TOCWindow
         ' click does nothing.
         pItem = m_application.Document.CommandBars.Find(pUID)
         If Not pItem Is Nothing Then
-            pItem.execute()
+            pItem.Execute()
         End If
     End Sub
     ''' <summary>
@@ -270,7 +270,7 @@ Partial Public Class TOCWindow
 
         pMouseCursor = New MouseCursor
         ' get the current active layout
-        ' save current active layout if it is a page or series layout
+        ' save current active layout through the manager that holds it
         pNode = Me.tvwLayouts.Nodes.Find(g_pActiveNodeKey, True)(0)
         If pNode.Parent.Name = "PageLayouts" Then
             pMouseCursor.SetCursor(2)
@@ -302,7 +302,7 @@ Partial Public Class TOCWindow
         ' When pages are listed, the new template's default page is bolded. Pages above the
         ' maximum are shown on the "$$MAX" node.
         If g_bListPages Then
-            lPage = CInt(m_FENDEVEXSeriesLayoutManager.TemplateDefaultPage(g_pActiveNodeKey))
+            lPage = m_FENDEVEXSeriesLayoutManager.TemplateDefaultPage(g_pActiveNodeKey)
             If lPage > g_lListPagesMaximum Then
                 pNode = tvwLayouts.Nodes.Find(m_pCurrentNode.Name & "Page$$MAX", True)(0)
                 pNode.NodeFont = New System.Drawing.Font(tvwLayouts.Font, FontStyle.Bold)
@@ -400,7 +400,7 @@ Partial Public Class TOCWindow
         m_application.StatusBar.Message(0) = ""
     End Sub
     Public Sub mnuSeriesTemplateRemove_Click(ByVal eventSender As Object, ByVal eventArgs As EventArgs)
-        Dim lCount As Object
+        Dim lSeriesCount As Object
         Dim lPageCount As Object
         Dim lTemplateCount As Object
         Dim lTotalCount As Object
@@ -411,11 +411,11 @@ Partial Public Class TOCWindow
         Select Case MsgBox("This operation can not be undone!" & vbNewLine & vbNewLine & "Remove selected Map Series Template?", MsgBoxStyle.YesNo, "Can't Undo")
             Case MsgBoxResult.Yes
                 lPageCount = m_FENDEVEXPageLayoutManager.Count
-                lCount = m_FENDEVEXSeriesLayoutManager.Count
+                lSeriesCount = m_FENDEVEXSeriesLayoutManager.Count
                 lTemplateCount = m_FENDEVEXBookLayoutManager.AllTemplateCount
                 ' The count covers page layouts, series templates and section templates together,
                 ' because the document must keep at least one layout of any kind.
-                lTotalCount = lPageCount + lCount + lTemplateCount
+                lTotalCount = lPageCount + lSeriesCount + lTemplateCount
                 If lTotalCount = 1 Then
                     MsgBox("There must always be at least one layout in document!" & vbNewLine & vbNewLine & "Creating default layout.", MsgBoxStyle.Information, "Creating Default Layout")
                     ' The default page layout is created before the last layout is removed, so the

@@ -18,17 +18,17 @@ Partial Public Class TOCWindow
 
     Public Sub mnuTemplateMoveDown_Click(ByVal eventSender As Object, ByVal eventArgs As EventArgs)
         ' The tree is rebuilt from the manager's template order, so it reflects the move.
-        m_FENDEVEXBookLayoutManager.MoveTemplate(m_pCurrentNodeKey, FENDEVEXBookLayoutManager.FENDEVEX_Move.FENDEVEX_MOVE_DOWN)
+        m_FENDEVEXBookLayoutManager.MoveTemplate(m_pCurrentNodeKey, FENDEVEXBookLayoutManager.FENDEVEX_Move.FENDEVEX_Move_Down)
         RefreshTreeView()
     End Sub
 
     Public Sub mnuTemplateMoveTop_Click(ByVal eventSender As Object, ByVal eventArgs As EventArgs)
-        m_FENDEVEXBookLayoutManager.MoveTemplate(m_pCurrentNodeKey, FENDEVEXBookLayoutManager.FENDEVEX_Move.FENDEVEX_MOVE_TOP)
+        m_FENDEVEXBookLayoutManager.MoveTemplate(m_pCurrentNodeKey, FENDEVEXBookLayoutManager.FENDEVEX_Move.FENDEVEX_Move_Top)
         RefreshTreeView()
     End Sub
 
     Public Sub mnuTemplateMoveUp_Click(ByVal eventSender As Object, ByVal eventArgs As EventArgs)
-        m_FENDEVEXBookLayoutManager.MoveTemplate(m_pCurrentNodeKey, FENDEVEXBookLayoutManager.FENDEVEX_Move.FENDEVEX_MOVE_UP)
+        m_FENDEVEXBookLayoutManager.MoveTemplate(m_pCurrentNodeKey, FENDEVEXBookLayoutManager.FENDEVEX_Move.FENDEVEX_Move_Up)
         RefreshTreeView()
     End Sub
 
@@ -39,20 +39,20 @@ Partial Public Class TOCWindow
         ' reached.
         If mnuTemplatePageSetDefault.Enabled = False Then Exit Sub
 
-        Dim pSectionName As String
-        Dim pTemplateName As String
+        Dim pTemplateKey As String
+        Dim pPageKey As String
         Dim lPageNumber As Integer
         Dim pUID As UID
         Dim sInput As String
         Dim vPage As Object
 
-        pSectionName = m_pCurrentNode.Parent.Name
-        pTemplateName = m_pCurrentNode.Name
+        pTemplateKey = m_pCurrentNode.Parent.Name
+        pPageKey = m_pCurrentNode.Name
 
         ' The clicked page belongs to a layout that is not active, so that layout is activated
         ' first. Activation is refused during an edit session. The clicked node is then made
         ' current again.
-        If pSectionName <> g_pActiveNodeKey Then
+        If pTemplateKey <> g_pActiveNodeKey Then
             If LayoutIsBeingEdited() = True Then
                 MsgBox("You must stop editing before changing the active layout!", vbCritical, "Stop Editing Session")
                 Exit Sub
@@ -60,12 +60,12 @@ Partial Public Class TOCWindow
 
             SetCurrent(m_pCurrentNode.Parent.Name)
             Activate()
-            SetCurrent(pTemplateName)
+            SetCurrent(pPageKey)
         End If
 
         ' Strips the parent key and "Page" from the node key to get the page part. For example,
         ' parent "T1" and node "T1Page3" give "3", and "T1Page$$MAX" gives "$$MAX".
-        vPage = Replace(m_pCurrentNode.Name, pSectionName & "Page", "")
+        vPage = Replace(m_pCurrentNode.Name, pTemplateKey & "Page", "")
         If vPage = "$$MAX" Then
 
             sInput = ""
@@ -83,13 +83,13 @@ Partial Public Class TOCWindow
             If lPageNumber < 1 Then Exit Sub
 
         Else
-            lPageNumber = CInt(Replace(m_pCurrentNode.Name, pSectionName & "Page", ""))
+            lPageNumber = CInt(Replace(m_pCurrentNode.Name, pTemplateKey & "Page", ""))
         End If
 
 
         ' The default page is stored before the refresh command runs, so the refreshed layout
         ' shows the new page.
-        m_FENDEVEXBookLayoutManager.SetTemplateDefaultPage(pSectionName, lPageNumber)
+        m_FENDEVEXBookLayoutManager.SetTemplateDefaultPage(pTemplateKey, lPageNumber)
 
         pUID = New UID
         pUID.Value = "FENDEVEXLayoutsCmds.RefreshLayout"
@@ -114,12 +114,12 @@ Partial Public Class TOCWindow
         If lPageNumber > g_lListPagesMaximum Then
             ' Pages above the maximum have no node of their own, so "..." is bolded instead. With
             ' a maximum of 20, page 35 bolds "Page$$MAX".
-            nd = Me.tvwLayouts.Nodes.Find(pSectionName & "Page$$MAX", True)(0)
+            nd = Me.tvwLayouts.Nodes.Find(pTemplateKey & "Page$$MAX", True)(0)
             nd.NodeFont = New System.Drawing.Font(Me.tvwLayouts.Font, System.Drawing.FontStyle.Bold)
             nd.Text = nd.Text
 
         Else
-            nd = Me.tvwLayouts.Nodes.Find(pSectionName & "Page" & lPageNumber, True)(0)
+            nd = Me.tvwLayouts.Nodes.Find(pTemplateKey & "Page" & lPageNumber, True)(0)
             nd.NodeFont = New System.Drawing.Font(Me.tvwLayouts.Font, System.Drawing.FontStyle.Bold)
             nd.Text = nd.Text
 
@@ -230,7 +230,7 @@ Partial Public Class TOCWindow
             Dim pBookKey As String
 
             Dim pNode As TreeNode
-            Dim pCTS As Collection
+            Dim pPageNames As Collection
 
             Dim pPageNo As Integer
 
@@ -277,15 +277,15 @@ Partial Public Class TOCWindow
                 tvwLayouts.Nodes.Find(pSeriesLayoutKey, True)(0).ContextMenuStrip = Me.mnuTreeViewContextMenu
 
                 If g_bListPages = True Then
-                    pPageNo = CInt(m_FENDEVEXSeriesLayoutManager.TemplateDefaultPage(pSeriesLayoutKey))
-                    pCTS = m_FENDEVEXSeriesLayoutManager.PartialTemplatePageNames(pSeriesLayoutKey, g_lListPagesMaximum)
+                    pPageNo = m_FENDEVEXSeriesLayoutManager.TemplateDefaultPage(pSeriesLayoutKey)
+                    pPageNames = m_FENDEVEXSeriesLayoutManager.PartialTemplatePageNames(pSeriesLayoutKey, g_lListPagesMaximum)
 
-                    If pCTS IsNot Nothing Then
-                        If pCTS.Count >= 1 Then
-                            For cc = 1 To pCTS.Count
+                    If pPageNames IsNot Nothing Then
+                        If pPageNames.Count >= 1 Then
+                            For cc = 1 To pPageNames.Count
                                 ' Series page keys are layoutKey & "Page" & index, for example
                                 ' "L1Page3". The set-default handler parses this form back.
-                                tvwLayouts.Nodes.Find(pSeriesLayoutKey, True)(0).Nodes.Add(pSeriesLayoutKey & "Page" & cc, pCTS.Item(cc), 9, 9)
+                                tvwLayouts.Nodes.Find(pSeriesLayoutKey, True)(0).Nodes.Add(pSeriesLayoutKey & "Page" & cc, pPageNames.Item(cc), 9, 9)
                                 tvwLayouts.Nodes.Find(pSeriesLayoutKey & "Page" & cc, True)(0).ContextMenuStrip = Me.mnuTreeViewContextMenu
 
                                 If cc = pPageNo And g_pActiveNodeKey = pSeriesLayoutKey Then
@@ -351,13 +351,13 @@ NextLayoutKey:
                     If g_bListPages = True Then
                         'Section Page and Default Pages from the SectionTemplate
                         pSectionTemplatePageKeys = m_FENDEVEXBookLayoutManager.SectionPageTemplateKeys(pSectionKey)
-                        pStartingPageNumber = CInt(m_FENDEVEXBookLayoutManager.SectionStartingPageNumber(pSectionKey))
+                        pStartingPageNumber = m_FENDEVEXBookLayoutManager.SectionStartingPageNumber(pSectionKey)
 
                         ' Loop for each template on a section "list" the pages that it has associated with it
                         For T = 1 To pTemplateKeys.Count
                             pTemplateKey = pTemplateKeys.Item(T)
-                            pPageNo = CInt(m_FENDEVEXBookLayoutManager.TemplateDefaultPage(pTemplateKey))
-                            pCTS = m_FENDEVEXBookLayoutManager.PartialTemplatePageNames(pTemplateKey, g_lListPagesMaximum)
+                            pPageNo = m_FENDEVEXBookLayoutManager.TemplateDefaultPage(pTemplateKey)
+                            pPageNames = m_FENDEVEXBookLayoutManager.PartialTemplatePageNames(pTemplateKey, g_lListPagesMaximum)
                             ' Loop for each page in pSectionTemplatePageKeys add pages to the node
                             For p = 1 To pSectionTemplatePageKeys.Count
 
@@ -374,7 +374,7 @@ NextLayoutKey:
 
                                 ' Only pages within the capped partial list returned for the
                                 ' template are shown.
-                                If pSectionPageNumberLocal <= pCTS.Count Then
+                                If pSectionPageNumberLocal <= pPageNames.Count Then
 
                                     If pTemplateKey = sTemp Then
                                         ' The label keeps the template's page name but replaces
@@ -382,15 +382,15 @@ NextLayoutKey:
                                         ' StartingPageNumber + p - 1. With starting page 5 and p =
                                         ' 3, "Sheet (2)" becomes "Sheet (7)". The -2 drops both
                                         ' the "(" and the space before it.
-                                        If Strings.Right(pCTS(pSectionPageNumberLocal), 1) = ")" Then
-                                            tvwLayouts.Nodes.Find(pTemplateKey, True)(0).Nodes.Add(pTemplateKey & "Page" & pSectionPageNumberLocal, Strings.Left(pCTS(pSectionPageNumberLocal), InStrRev(pCTS(pSectionPageNumberLocal), "(", , vbTextCompare) - 2) & " (" & pStartingPageNumber + p - 1 & ")", 10, 10)
+                                        If Strings.Right(pPageNames(pSectionPageNumberLocal), 1) = ")" Then
+                                            tvwLayouts.Nodes.Find(pTemplateKey, True)(0).Nodes.Add(pTemplateKey & "Page" & pSectionPageNumberLocal, Strings.Left(pPageNames(pSectionPageNumberLocal), InStrRev(pPageNames(pSectionPageNumberLocal), "(", , vbTextCompare) - 2) & " (" & pStartingPageNumber + p - 1 & ")", 10, 10)
                                             tvwLayouts.Nodes.Find(pTemplateKey & "Page" & pSectionPageNumberLocal, True)(0).ContextMenuStrip = Me.mnuTreeViewContextMenu
                                         Else
-                                            If InStr(1, CStr(pCTS(pSectionPageNumberLocal)), " ", vbBinaryCompare) > 0 Then
+                                            If InStr(1, CStr(pPageNames(pSectionPageNumberLocal)), " ", vbBinaryCompare) > 0 Then
                                                 ' When there is no trailing "(...)", the last word
                                                 ' is dropped instead. For example, "Sheet 2" becomes
                                                 ' "Sheet (7)".
-                                                tvwLayouts.Nodes.Find(pTemplateKey, True)(0).Nodes.Add(pTemplateKey & "Page" & pSectionPageNumberLocal, Strings.Left(pCTS(pSectionPageNumberLocal), InStrRev(pCTS(pSectionPageNumberLocal), " ", , vbTextCompare) - 1) & " (" & pStartingPageNumber + p - 1 & ")", 10, 10)
+                                                tvwLayouts.Nodes.Find(pTemplateKey, True)(0).Nodes.Add(pTemplateKey & "Page" & pSectionPageNumberLocal, Strings.Left(pPageNames(pSectionPageNumberLocal), InStrRev(pPageNames(pSectionPageNumberLocal), " ", , vbTextCompare) - 1) & " (" & pStartingPageNumber + p - 1 & ")", 10, 10)
                                                 tvwLayouts.Nodes.Find(pTemplateKey & "Page" & pSectionPageNumberLocal, True)(0).ContextMenuStrip = Me.mnuTreeViewContextMenu
                                             Else
                                                 ' When the name has no space, the label is only the
