@@ -31,30 +31,30 @@ Partial Public Class TOCWindow
             ' flag False and show no menu.
             Select Case m_pCurrentNode.ImageIndex
                 Case 1
-                    'active type DND
+                    'PageLayouts
                 Case 2
-                    'Layouts
+                    'PageLayout
                     m_bIsDragandDrop = True
                     ' DoDragDrop blocks until the drop ends, so the code below runs after
                     ' tvwLayouts_DragDrop has set or cleared the flag and the drop key.
                     Me.DoDragDrop(e.Item, DragDropEffects.Move)
                 Case 3
                 Case 4
-                    'SeriesLayouts
+                    'SeriesLayout
                     m_bIsDragandDrop = True
                     Me.DoDragDrop(e.Item, DragDropEffects.Move)
                 Case 5
                 Case 6
-                    'Section Template
+                    'Book
                 Case 7
-                    'Seperator
+                    'Section
                 Case 8
                     m_bIsDragandDrop = True
                     Me.DoDragDrop(e.Item, DragDropEffects.Move)
                 Case 9
-                    'Template
+                    'SeriesLayoutPage
                 Case 10
-                    'Seperator
+                    'SectionTemplatePage
             End Select
         End If
         ' Still True only when the drop landed on an accepted node; DragLeave and the rejected
@@ -85,38 +85,38 @@ Partial Public Class TOCWindow
         ' appears.
         Select Case TargetNode.ImageIndex
             Case 1
-                'active type DND
+                'PageLayouts
                 m_bIsDragandDrop = True
                 m_DragDropNodeKey = TargetNode.Name
             Case 2
-                'Layouts
+                'PageLayout
                 m_bIsDragandDrop = True
                 m_DragDropNodeKey = TargetNode.Name
             Case 3
                 m_bIsDragandDrop = True
                 m_DragDropNodeKey = TargetNode.Name
             Case 4
-                'SeriesLayouts
+                'SeriesLayout
                 m_bIsDragandDrop = True
                 m_DragDropNodeKey = TargetNode.Name
             Case 5
                 m_bIsDragandDrop = False
             Case 6
-                'Section Template
+                'Book
                 m_bIsDragandDrop = False
             Case 7
-                'Seperator
+                'Section
                 m_bIsDragandDrop = True
                 m_DragDropNodeKey = TargetNode.Name
             Case 8
-                'Page Template
+                'SectionTemplate
                 m_bIsDragandDrop = True
                 m_DragDropNodeKey = TargetNode.Name
             Case 9
-                'Seperator
+                'SeriesLayoutPage
                 m_bIsDragandDrop = False
             Case 10
-                'Maps
+                'SectionTemplatePage
                 m_bIsDragandDrop = False
         End Select
     End Sub
@@ -134,32 +134,32 @@ Partial Public Class TOCWindow
             ' the previous effect in place.
             Select Case TargetNode.ImageIndex
                 Case 1
-                    'active type DND
+                    'PageLayouts
                     e.Effect = DragDropEffects.Move
                 Case 2
-                    'Layouts
+                    'PageLayout
                     e.Effect = DragDropEffects.Move
                 Case 3
                     e.Effect = DragDropEffects.Move
                 Case 4
-                    'SeriesLayouts
+                    'SeriesLayout
                     e.Effect = DragDropEffects.Move
                 Case 5
                     e.Effect = DragDropEffects.None
                 Case 6
-                    'Section Template
+                    'Book
                     e.Effect = DragDropEffects.None
                 Case 7
-                    'Seperator
+                    'Section
                     e.Effect = DragDropEffects.Move
                 Case 8
-                    'Page Template
+                    'SectionTemplate
                     e.Effect = DragDropEffects.Move
                 Case 9
-                    'Seperator
+                    'SeriesLayoutPage
                     e.Effect = DragDropEffects.None
                 Case 10
-                    'Maps
+                    'SectionTemplatePage
                     e.Effect = DragDropEffects.None
             End Select
         Else

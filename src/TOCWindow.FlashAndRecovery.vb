@@ -52,7 +52,6 @@ Partial Public Class TOCWindow
         Dim pPoly As IGeometry
         pPoly = General_Functions.Env2Polygon(pEnv)
 
-        Dim dblSize As Double
         Dim vPauseResult As Object
 
         Dim pPoints As IPointCollection
@@ -100,8 +99,7 @@ Partial Public Class TOCWindow
         pScreenDisplay.DrawPolyline(pGeometry2)
         pScreenDisplay.FinishDrawing()
 
-        dblSize = 0.25
-        vPauseResult = General_Functions.Pause(dblSize)
+        vPauseResult = General_Functions.Pause(0.25)
         ' This refresh erases the flash.
         pActiveView.PartialRefresh(esriViewDrawPhase.esriViewForeground, Nothing, Nothing)
         System.Windows.Forms.Application.DoEvents()
@@ -117,7 +115,7 @@ Partial Public Class TOCWindow
     ''' Stores a copy of the current layout under a dated name, makes it the active tree node and
     ''' warns the user.
     ''' </summary>
-    Private Sub RecoverFromUnkownActiveLayout()
+    Private Sub RecoverFromUnknownActiveLayout()
         Dim strMsg As String
         Dim strLayoutName As String
 

@@ -25,7 +25,7 @@ Partial Public Class TOCWindow
         Dim PageKeys As Collection
         Dim SeriesKey As String
         Dim SeriesKeys As Collection
-        Dim pSeriesLayoutNode As TreeNode
+        Dim pNode As TreeNode
         Dim SectionKey As String
         Dim SectionKeys As Collection
         Dim TemplateKey As String
@@ -34,7 +34,7 @@ Partial Public Class TOCWindow
         Dim BookKey As String
         Dim BookKeys As Collection
         Dim SectionPageTemplateKey As String
-        Dim DummyKey() As String
+        Dim KeyParts() As String
         Dim SectionOffset As Integer
 
         'Save info on which nodes are expanded
@@ -76,11 +76,11 @@ Partial Public Class TOCWindow
                             ' The default page is bolded only when this series is the active
                             ' layout.
                             If k = p And g_pActiveNodeKey = SeriesKey Then
-                                pSeriesLayoutNode = tvwLayouts.Nodes.Find(SeriesKey & "Page" & k, True).GetValue(0)
-                                pSeriesLayoutNode.NodeFont = New System.Drawing.Font(tvwLayouts.Font, FontStyle.Bold)
+                                pNode = tvwLayouts.Nodes.Find(SeriesKey & "Page" & k, True).GetValue(0)
+                                pNode.NodeFont = New System.Drawing.Font(tvwLayouts.Font, FontStyle.Bold)
                                 ' Text is assigned again so the node is measured in the bold
                                 ' font, which keeps the bold label from being clipped.
-                                pSeriesLayoutNode.Text = pSeriesLayoutNode.Text
+                                pNode.Text = pNode.Text
                             End If
                             'Limit how many series pages to list
                             If k >= g_lListPagesMaximum Then
@@ -89,9 +89,9 @@ Partial Public Class TOCWindow
                                 ' The "..." node is bolded when the default page lies beyond
                                 ' the listing limit.
                                 If p > g_lListPagesMaximum And g_pActiveNodeKey = SeriesKey Then
-                                    pSeriesLayoutNode = tvwLayouts.Nodes.Find(SeriesKey & "Page" & "$$MAX", True).GetValue(0)
-                                    pSeriesLayoutNode.NodeFont = New System.Drawing.Font(tvwLayouts.Font, FontStyle.Bold)
-                                    pSeriesLayoutNode.Text = pSeriesLayoutNode.Text
+                                    pNode = tvwLayouts.Nodes.Find(SeriesKey & "Page" & "$$MAX", True).GetValue(0)
+                                    pNode.NodeFont = New System.Drawing.Font(tvwLayouts.Font, FontStyle.Bold)
+                                    pNode.Text = pNode.Text
                                 End If
                                 Exit For
                             End If
@@ -141,10 +141,10 @@ Partial Public Class TOCWindow
                             ' For example, "T3$2" gives template "T3" and page 2 of that
                             ' template. A template key must not contain "$", or the split
                             ' takes the wrong parts.
-                            DummyKey = Split(SectionPageTemplateKey, "$", -1)
-                            SectionPageTemplateKey = DummyKey.GetValue(0)
+                            KeyParts = Split(SectionPageTemplateKey, "$", -1)
+                            SectionPageTemplateKey = KeyParts.GetValue(0)
                             ' CInt throws if the part after "$" is not numeric.
-                            k = CInt(DummyKey.GetValue(1))
+                            k = CInt(KeyParts.GetValue(1))
                             ' Pages past the end of the partial page list for this template
                             ' are skipped.
                             If k <= PageKeys.Count Then
@@ -169,9 +169,9 @@ Partial Public Class TOCWindow
                                         tvwLayouts.Nodes.Find(TemplateKey & "Page" & k, True).GetValue(0).ContextMenuStrip = Me.mnuTreeViewContextMenu
                                     End If
                                     If k = p And g_pActiveNodeKey = TemplateKey Then
-                                        pSeriesLayoutNode = tvwLayouts.Nodes.Find(TemplateKey & "Page" & k, True).GetValue(0)
-                                        pSeriesLayoutNode.NodeFont = New System.Drawing.Font(tvwLayouts.Font, FontStyle.Bold)
-                                        pSeriesLayoutNode.Text = pSeriesLayoutNode.Text
+                                        pNode = tvwLayouts.Nodes.Find(TemplateKey & "Page" & k, True).GetValue(0)
+                                        pNode.NodeFont = New System.Drawing.Font(tvwLayouts.Font, FontStyle.Bold)
+                                        pNode.Text = pNode.Text
                                     End If
                                     ' Exit For leaves only the q loop, so the next template
                                     ' still gets its pages.
@@ -179,9 +179,9 @@ Partial Public Class TOCWindow
                                         tvwLayouts.Nodes.Find(TemplateKey, True).GetValue(0).Nodes.Add(TemplateKey & "Page" & "$$MAX", "...", 10, 10)
                                         tvwLayouts.Nodes.Find(TemplateKey & "Page" & "$$MAX", True).GetValue(0).ContextMenuStrip = Me.mnuTreeViewContextMenu
                                         If p > g_lListPagesMaximum And g_pActiveNodeKey = TemplateKey Then
-                                            pSeriesLayoutNode = tvwLayouts.Nodes.Find(TemplateKey & "Page" & "$$MAX", True).GetValue(0)
-                                            pSeriesLayoutNode.NodeFont = New System.Drawing.Font(tvwLayouts.Font, FontStyle.Bold)
-                                            pSeriesLayoutNode.Text = pSeriesLayoutNode.Text
+                                            pNode = tvwLayouts.Nodes.Find(TemplateKey & "Page" & "$$MAX", True).GetValue(0)
+                                            pNode.NodeFont = New System.Drawing.Font(tvwLayouts.Font, FontStyle.Bold)
+                                            pNode.Text = pNode.Text
                                         End If
                                         Exit For
                                     End If
@@ -201,30 +201,30 @@ Partial Public Class TOCWindow
         If j > 0 Then
             ' On this path g_pActiveNodeKey must name a node in the rebuilt tree, or
             ' GetValue(0) throws on the empty result.
-            pSeriesLayoutNode = tvwLayouts.Nodes.Find(g_pActiveNodeKey, True).GetValue(0)
-            pSeriesLayoutNode.NodeFont = New System.Drawing.Font(tvwLayouts.Font, FontStyle.Bold)
+            pNode = tvwLayouts.Nodes.Find(g_pActiveNodeKey, True).GetValue(0)
+            pNode.NodeFont = New System.Drawing.Font(tvwLayouts.Font, FontStyle.Bold)
             ' The " (Active)" suffix is only for display. AfterLabelEdit strips it before a
             ' rename is saved.
-            pSeriesLayoutNode.Text = pSeriesLayoutNode.Text & " (Active)"
+            pNode.Text = pNode.Text & " (Active)"
             ' The selection survives a rebuild if its key still exists; otherwise it falls
             ' back to the active node.
             If KeyExists(m_pCurrentNodeKey) = False Then m_pCurrentNodeKey = g_pActiveNodeKey
-            Me.ActiveNodeName = pSeriesLayoutNode.Text
+            Me.ActiveNodeName = pNode.Text
             Me.ActiveNodeType = GetNodeType(g_pActiveNodeKey)
-            pSeriesLayoutNode = tvwLayouts.Nodes.Find(m_pCurrentNodeKey, True).GetValue(0)
-            tvwLayouts.SelectedNode = pSeriesLayoutNode
-            Me.CurrentNodeName = pSeriesLayoutNode.Text
+            pNode = tvwLayouts.Nodes.Find(m_pCurrentNodeKey, True).GetValue(0)
+            tvwLayouts.SelectedNode = pNode
+            Me.CurrentNodeName = pNode.Text
             Me.CurrentNodeKey = m_pCurrentNodeKey
             Me.CurrentNodeType = GetNodeType(m_pCurrentNodeKey)
-            m_pCurrentNode = pSeriesLayoutNode
+            m_pCurrentNode = pNode
 
             ' Every rebuild clears the pending copy sources, so a paste needs a fresh copy.
             m_pCopyFromPageLayout = ""
             m_pCopyFromSeriesTemplateLayout = ""
             m_pCopyFromSectionTemplateLayout = ""
         Else
-            pSeriesLayoutNode = Nothing
-            tvwLayouts.SelectedNode = pSeriesLayoutNode
+            pNode = Nothing
+            tvwLayouts.SelectedNode = pNode
             ' With an empty tree, the active and current names, keys and types are all reset
             ' to empty strings.
             Me.ActiveNodeName = ""
@@ -233,7 +233,7 @@ Partial Public Class TOCWindow
             Me.CurrentNodeKey = ""
             Me.CurrentNodeType = ""
             g_pActiveNodeKey = ""
-            m_pCurrentNode = pSeriesLayoutNode
+            m_pCurrentNode = pNode
             m_pCopyFromPageLayout = ""
             m_pCopyFromSeriesTemplateLayout = ""
             m_pCopyFromSectionTemplateLayout = ""
@@ -299,11 +299,7 @@ Partial Public Class TOCWindow
     ''' </summary>
     Public Function GetTemplateCount() As Integer
         'Get number of templates
-        Dim nTemplates As Integer
-
-        nTemplates = m_FENDEVEXPageLayoutManager.Count + m_FENDEVEXSeriesLayoutManager.Count + m_FENDEVEXBookLayoutManager.AllTemplateCount
-
-        GetTemplateCount = nTemplates
+        GetTemplateCount = m_FENDEVEXPageLayoutManager.Count + m_FENDEVEXSeriesLayoutManager.Count + m_FENDEVEXBookLayoutManager.AllTemplateCount
     End Function
     Public Sub RefreshTOC()
         RefreshTreeView()
@@ -313,16 +309,13 @@ Partial Public Class TOCWindow
     ''' section nodes do nothing.
     ''' </summary>
     Public Sub Activate()
-        Dim pType As String
-
         ' This compares the node's Name, while GetNodeType uses m_pCurrentNodeKey. AfterSelect
         ' keeps the two in step.
         If m_pCurrentNode.Name = g_pActiveNodeKey Then
             MsgBox("Layout is already active!", MsgBoxStyle.Information + MsgBoxStyle.OkOnly, "Already Active")
             Exit Sub
         Else
-            pType = GetNodeType(m_pCurrentNodeKey)
-            Select Case pType
+            Select Case GetNodeType(m_pCurrentNodeKey)
                 Case "PageLayout"
                     mnuPageLayoutActivate_Click(mnuPageLayoutActivate, New System.EventArgs)
                 Case "SeriesLayout"
@@ -354,11 +347,7 @@ Partial Public Class TOCWindow
     ''' Searches all levels of the tree by node Name.
     ''' </summary>
     Private Function KeyExists(ByRef Key As String) As Boolean
-        Dim pArray() As TreeNode
-
-        pArray = tvwLayouts.Nodes.Find(Key, True)
-
-        If pArray.Length > 0 Then
+        If tvwLayouts.Nodes.Find(Key, True).Length > 0 Then
             Return True
         Else
             Return False

@@ -32,8 +32,8 @@ Partial Public Class TOCWindow
     graphicsContainer.Reset()
     Dim pElement As IElement
     Dim pElementProperties As IElementProperties
-    Dim layname As String
-    Dim txtName As String
+    Dim elementName As String
+    Dim childName As String
     Dim mapFrame As IMapFrame
     Dim groupElement As IGroupElement
     Dim childElement As IElement
@@ -48,11 +48,11 @@ Partial Public Class TOCWindow
     ' Index, legend and detail frame groups are listed by the later passes, so they appear after
     ' these rows in the grid.
     pElement = graphicsContainer.Next
-    layname = ""
-    txtName = ""
+    elementName = ""
+    childName = ""
     isML = False
-    Dim mapFrameMLtype As String
-    mapFrameMLtype = ""
+    Dim elementMLtype As String
+    elementMLtype = ""
     Dim childMLtype As String
     childMLtype = ""
     isMLchildren = False
@@ -60,8 +60,8 @@ Partial Public Class TOCWindow
     ' previous one.
     While Not pElement Is Nothing
       isML = False
-      layname = ""
-      mapFrameMLtype = ""
+      elementName = ""
+      elementMLtype = ""
       If TypeOf pElement Is IMapFrame Then
         mapFrame = pElement
         ' Map series, locator and key frames are tested as an ElseIf chain, so only the first
@@ -70,59 +70,59 @@ Partial Public Class TOCWindow
           isML = True
           ' Roles are joined with ", ". For example, a plain frame with both the thematic and the
           ' anchor role shows "Thematic Series Frame, Anchor".
-          If Len(mapFrameMLtype) <= 0 Then
-            mapFrameMLtype = "Map Series Frame"
+          If Len(elementMLtype) <= 0 Then
+            elementMLtype = "Map Series Frame"
           Else
-            mapFrameMLtype = mapFrameMLtype & ", " & "Map Series Frame"
+            elementMLtype = elementMLtype & ", " & "Map Series Frame"
           End If
           If m_pAnchorManager.IsAnchorElement(pElement) Then
-            If Len(mapFrameMLtype) <= 0 Then
-              mapFrameMLtype = "Anchor"
+            If Len(elementMLtype) <= 0 Then
+              elementMLtype = "Anchor"
             Else
-              mapFrameMLtype = mapFrameMLtype & ", " & "Anchor"
+              elementMLtype = elementMLtype & ", " & "Anchor"
             End If
           End If
         ElseIf m_pSeriesLocatorManager.IsSeriesLocatorFrame(mapFrame) Then
           isML = True
-          If Len(mapFrameMLtype) <= 0 Then
-            mapFrameMLtype = "Series Locator Frame"
+          If Len(elementMLtype) <= 0 Then
+            elementMLtype = "Series Locator Frame"
           Else
-            mapFrameMLtype = mapFrameMLtype & ", " & "Series Locator Frame"
+            elementMLtype = elementMLtype & ", " & "Series Locator Frame"
           End If
           If m_pAnchorManager.IsAnchorElement(pElement) Then
-            If Len(mapFrameMLtype) <= 0 Then
-              mapFrameMLtype = "Anchor"
+            If Len(elementMLtype) <= 0 Then
+              elementMLtype = "Anchor"
             Else
-              mapFrameMLtype = mapFrameMLtype & ", " & "Anchor"
+              elementMLtype = elementMLtype & ", " & "Anchor"
             End If
           End If
         ElseIf m_pSeriesKeyManager.IsSeriesKeyFrame(mapFrame) Then
           isML = True
-          If Len(mapFrameMLtype) <= 0 Then
-            mapFrameMLtype = "Series Key Frame"
+          If Len(elementMLtype) <= 0 Then
+            elementMLtype = "Series Key Frame"
           Else
-            mapFrameMLtype = mapFrameMLtype & ", " & "Series Key Frame"
+            elementMLtype = elementMLtype & ", " & "Series Key Frame"
           End If
           If m_pAnchorManager.IsAnchorElement(pElement) Then
-            If Len(mapFrameMLtype) <= 0 Then
-              mapFrameMLtype = "Anchor"
+            If Len(elementMLtype) <= 0 Then
+              elementMLtype = "Anchor"
             Else
-              mapFrameMLtype = mapFrameMLtype & ", " & "Anchor"
+              elementMLtype = elementMLtype & ", " & "Anchor"
             End If
           End If
         End If
         If m_pThematicSeriesManager.IsThematicSeriesFrame(mapFrame) Then
           isML = True
-          If Len(mapFrameMLtype) <= 0 Then
-            mapFrameMLtype = "Thematic Series Frame"
+          If Len(elementMLtype) <= 0 Then
+            elementMLtype = "Thematic Series Frame"
           Else
-            mapFrameMLtype = mapFrameMLtype & ", " & "Thematic Series Frame"
+            elementMLtype = elementMLtype & ", " & "Thematic Series Frame"
           End If
           If m_pAnchorManager.IsAnchorElement(pElement) Then
-            If Len(mapFrameMLtype) <= 0 Then
-              mapFrameMLtype = "Anchor"
+            If Len(elementMLtype) <= 0 Then
+              elementMLtype = "Anchor"
             Else
-              mapFrameMLtype = mapFrameMLtype & ", " & "Anchor"
+              elementMLtype = elementMLtype & ", " & "Anchor"
             End If
           End If
         End If
@@ -132,31 +132,31 @@ Partial Public Class TOCWindow
         ' and no anchor shows "Series Text, Geo-Text".
         If m_pSeriesTextManager.IsSeriesTextElement(txtElement) Then
           isML = True
-          If Len(mapFrameMLtype) <= 0 Then
-            mapFrameMLtype = "Series Text"
+          If Len(elementMLtype) <= 0 Then
+            elementMLtype = "Series Text"
           Else
-            mapFrameMLtype = mapFrameMLtype & ", " & "Series Text"
+            elementMLtype = elementMLtype & ", " & "Series Text"
           End If
           If m_pAnchorManager.IsAnchorElement(pElement) Then
-            If Len(mapFrameMLtype) <= 0 Then
-              mapFrameMLtype = "Anchor"
+            If Len(elementMLtype) <= 0 Then
+              elementMLtype = "Anchor"
             Else
-              mapFrameMLtype = mapFrameMLtype & ", " & "Anchor"
+              elementMLtype = elementMLtype & ", " & "Anchor"
             End If
           End If
         End If
         If m_pGeoTextManager.IsGeoTextElement(txtElement) Then
           isML = True
-          If Len(mapFrameMLtype) <= 0 Then
-            mapFrameMLtype = "Geo-Text"
+          If Len(elementMLtype) <= 0 Then
+            elementMLtype = "Geo-Text"
           Else
-            mapFrameMLtype = mapFrameMLtype & ", " & "Geo-Text"
+            elementMLtype = elementMLtype & ", " & "Geo-Text"
           End If
           If m_pAnchorManager.IsAnchorElement(pElement) Then
-            If Len(mapFrameMLtype) <= 0 Then
-              mapFrameMLtype = "Anchor"
+            If Len(elementMLtype) <= 0 Then
+              elementMLtype = "Anchor"
             Else
-              mapFrameMLtype = mapFrameMLtype & ", " & "Anchor"
+              elementMLtype = elementMLtype & ", " & "Anchor"
             End If
           End If
         End If
@@ -169,7 +169,7 @@ Partial Public Class TOCWindow
         Do Until childElement Is Nothing
           isMLchildren = False
           childMLtype = ""
-          layname = ""
+          elementName = ""
 
           If TypeOf childElement Is IMapFrame Then
             mapFrame = childElement
@@ -228,9 +228,9 @@ Partial Public Class TOCWindow
           If isMLchildren Then
             m_pSelriNexElements.Add(childElement)
             pElementProperties = childElement
-            layname = pElementProperties.Name
-            If Len(layname) <= 0 Then layname = "Unnamed Element"
-            DataGridElementList.Rows.Add(New String() {layname, childMLtype})
+            elementName = pElementProperties.Name
+            If Len(elementName) <= 0 Then elementName = "Unnamed Element"
+            DataGridElementList.Rows.Add(New String() {elementName, childMLtype})
           End If
           childElement = enumElement.Next
         Loop
@@ -240,7 +240,7 @@ Partial Public Class TOCWindow
         ' Group children are indexed from 0. An empty group runs no iterations and adds no rows.
         For i = 0 To groupElement.ElementCount - 1
           isMLchildren = False
-          txtName = ""
+          childName = ""
           childMLtype = ""
           MLelement = groupElement.Element(CInt(i))
           If TypeOf MLelement Is IMapFrame Then
@@ -297,9 +297,9 @@ Partial Public Class TOCWindow
           If isMLchildren Then
             m_pSelriNexElements.Add(MLelement)
             pElementProperties = MLelement
-            txtName = pElementProperties.Name
-            If Len(txtName) <= 0 Then txtName = "Unnamed Element"
-            DataGridElementList.Rows.Add(New String() {txtName, childMLtype})
+            childName = pElementProperties.Name
+            If Len(childName) <= 0 Then childName = "Unnamed Element"
+            DataGridElementList.Rows.Add(New String() {childName, childMLtype})
           End If
         Next
       End If
@@ -314,18 +314,18 @@ Partial Public Class TOCWindow
           ' VB's And evaluates all four manager calls even when an earlier one is already False.
           If (Not m_pSeriesIndexManager.IsSeriesIndexElement(pGroupElem)) And (Not m_pPageIndexManager.IsPageIndexElement(pGroupElem)) And (Not m_pDynamicLegendManager.IsDynamicLegendElement(pGroupElem)) And (Not m_pDetailFrameManager.IsDetailFrameElement(pGroupElem)) Then
             isML = True
-            If Len(mapFrameMLtype) <= 0 Then
-              mapFrameMLtype = "Anchor"
+            If Len(elementMLtype) <= 0 Then
+              elementMLtype = "Anchor"
             Else
-              mapFrameMLtype = mapFrameMLtype & ", " & "Anchor"
+              elementMLtype = elementMLtype & ", " & "Anchor"
             End If
           End If
         Else
           isML = True
-          If Len(mapFrameMLtype) <= 0 Then
-            mapFrameMLtype = "Anchor"
+          If Len(elementMLtype) <= 0 Then
+            elementMLtype = "Anchor"
           Else
-            mapFrameMLtype = mapFrameMLtype & ", " & "Anchor"
+            elementMLtype = elementMLtype & ", " & "Anchor"
           End If
         End If
       End If
@@ -333,9 +333,9 @@ Partial Public Class TOCWindow
       If isML Then
         m_pSelriNexElements.Add(pElement)
         pElementProperties = pElement
-        layname = pElementProperties.Name
-        If Len(layname) <= 0 Then layname = "Unnamed Element"
-        DataGridElementList.Rows.Add(New String() {layname, mapFrameMLtype})
+        elementName = pElementProperties.Name
+        If Len(elementName) <= 0 Then elementName = "Unnamed Element"
+        DataGridElementList.Rows.Add(New String() {elementName, elementMLtype})
       End If
 
       pElement = graphicsContainer.Next
@@ -347,22 +347,22 @@ Partial Public Class TOCWindow
     pElement = graphicsContainer.Next
     While Not pElement Is Nothing
       isML = False
-      layname = ""
-      mapFrameMLtype = ""
+      elementName = ""
+      elementMLtype = ""
       If TypeOf pElement Is IGroupElement Then
         Dim pGroupElem As IGroupElement
         pGroupElem = pElement
         If m_pSeriesIndexManager.IsSeriesIndexElement(pGroupElem) Then
           isML = True
-          mapFrameMLtype = "Series Index"
+          elementMLtype = "Series Index"
         End If
         ' In this pass the anchor test only adds text. An anchor group without the index role is
         ' not listed here, because the first pass already did that.
         If m_pAnchorManager.IsAnchorElement(pElement) Then
-          If Len(mapFrameMLtype) <= 0 Then
-            mapFrameMLtype = "Anchor"
+          If Len(elementMLtype) <= 0 Then
+            elementMLtype = "Anchor"
           Else
-            mapFrameMLtype = mapFrameMLtype & ", " & "Anchor"
+            elementMLtype = elementMLtype & ", " & "Anchor"
           End If
         End If
         pGroupElem = Nothing
@@ -370,9 +370,9 @@ Partial Public Class TOCWindow
       If isML Then
         m_pSelriNexElements.Add(pElement)
         pElementProperties = pElement
-        layname = pElementProperties.Name
-        If Len(layname) <= 0 Then layname = "Unnamed Element"
-        DataGridElementList.Rows.Add(New String() {layname, mapFrameMLtype})
+        elementName = pElementProperties.Name
+        If Len(elementName) <= 0 Then elementName = "Unnamed Element"
+        DataGridElementList.Rows.Add(New String() {elementName, elementMLtype})
       End If
       pElement = graphicsContainer.Next
     End While
@@ -382,20 +382,20 @@ Partial Public Class TOCWindow
     pElement = graphicsContainer.Next
     While Not pElement Is Nothing
       isML = False
-      layname = ""
-      mapFrameMLtype = ""
+      elementName = ""
+      elementMLtype = ""
       If TypeOf pElement Is IGroupElement Then
         Dim pGroupElem As IGroupElement
         pGroupElem = pElement
         If m_pPageIndexManager.IsPageIndexElement(pGroupElem) Then
           isML = True
-          mapFrameMLtype = "Page Index"
+          elementMLtype = "Page Index"
         End If
         If m_pAnchorManager.IsAnchorElement(pElement) Then
-          If Len(mapFrameMLtype) <= 0 Then
-            mapFrameMLtype = "Anchor"
+          If Len(elementMLtype) <= 0 Then
+            elementMLtype = "Anchor"
           Else
-            mapFrameMLtype = mapFrameMLtype & ", " & "Anchor"
+            elementMLtype = elementMLtype & ", " & "Anchor"
           End If
         End If
         pGroupElem = Nothing
@@ -403,9 +403,9 @@ Partial Public Class TOCWindow
       If isML Then
         m_pSelriNexElements.Add(pElement)
         pElementProperties = pElement
-        layname = pElementProperties.Name
-        If Len(layname) <= 0 Then layname = "Unnamed Element"
-        DataGridElementList.Rows.Add(New String() {layname, mapFrameMLtype})
+        elementName = pElementProperties.Name
+        If Len(elementName) <= 0 Then elementName = "Unnamed Element"
+        DataGridElementList.Rows.Add(New String() {elementName, elementMLtype})
       End If
       pElement = graphicsContainer.Next
     End While
@@ -415,20 +415,20 @@ Partial Public Class TOCWindow
     pElement = graphicsContainer.Next
     While Not pElement Is Nothing
       isML = False
-      layname = ""
-      mapFrameMLtype = ""
+      elementName = ""
+      elementMLtype = ""
       If TypeOf pElement Is IGroupElement Then
         Dim pGroupElem As IGroupElement
         pGroupElem = pElement
         If m_pDynamicLegendManager.IsDynamicLegendElement(pGroupElem) Then
           isML = True
-          mapFrameMLtype = "Dynamic Legend"
+          elementMLtype = "Dynamic Legend"
         End If
         If m_pAnchorManager.IsAnchorElement(pElement) Then
-          If Len(mapFrameMLtype) <= 0 Then
-            mapFrameMLtype = "Anchor"
+          If Len(elementMLtype) <= 0 Then
+            elementMLtype = "Anchor"
           Else
-            mapFrameMLtype = mapFrameMLtype & ", " & "Anchor"
+            elementMLtype = elementMLtype & ", " & "Anchor"
           End If
         End If
         pGroupElem = Nothing
@@ -436,9 +436,9 @@ Partial Public Class TOCWindow
       If isML Then
         m_pSelriNexElements.Add(pElement)
         pElementProperties = pElement
-        layname = pElementProperties.Name
-        If Len(layname) <= 0 Then layname = "Unnamed Element"
-        DataGridElementList.Rows.Add(New String() {layname, mapFrameMLtype})
+        elementName = pElementProperties.Name
+        If Len(elementName) <= 0 Then elementName = "Unnamed Element"
+        DataGridElementList.Rows.Add(New String() {elementName, elementMLtype})
       End If
       pElement = graphicsContainer.Next
     End While
@@ -448,20 +448,20 @@ Partial Public Class TOCWindow
     pElement = graphicsContainer.Next
     While Not pElement Is Nothing
       isML = False
-      layname = ""
-      mapFrameMLtype = ""
+      elementName = ""
+      elementMLtype = ""
       If TypeOf pElement Is IGroupElement Then
         Dim pGroupElem As IGroupElement
         pGroupElem = pElement
         If m_pDetailFrameManager.IsDetailFrameElement(pGroupElem) Then
           isML = True
-          mapFrameMLtype = "Detail Frame"
+          elementMLtype = "Detail Frame"
         End If
         If m_pAnchorManager.IsAnchorElement(pElement) Then
-          If Len(mapFrameMLtype) <= 0 Then
-            mapFrameMLtype = "Anchor"
+          If Len(elementMLtype) <= 0 Then
+            elementMLtype = "Anchor"
           Else
-            mapFrameMLtype = mapFrameMLtype & ", " & "Anchor"
+            elementMLtype = elementMLtype & ", " & "Anchor"
           End If
         End If
         pGroupElem = Nothing
@@ -469,9 +469,9 @@ Partial Public Class TOCWindow
       If isML Then
         m_pSelriNexElements.Add(pElement)
         pElementProperties = pElement
-        layname = pElementProperties.Name
-        If Len(layname) <= 0 Then layname = "Unnamed Element"
-        DataGridElementList.Rows.Add(New String() {layname, mapFrameMLtype})
+        elementName = pElementProperties.Name
+        If Len(elementName) <= 0 Then elementName = "Unnamed Element"
+        DataGridElementList.Rows.Add(New String() {elementName, elementMLtype})
       End If
       pElement = graphicsContainer.Next
     End While
@@ -532,25 +532,25 @@ Partial Public Class TOCWindow
 
     Dim pElementProperties As IElementProperties
     pElementProperties = pElement
-    Dim layname As String
-    layname = pElementProperties.Name
+    Dim elementName As String
+    elementName = pElementProperties.Name
 
-    Dim pPropertySet As IComPropertySheet
-    pPropertySet = New ComPropertySheet
+    Dim pPropertySheet As IComPropertySheet
+    pPropertySheet = New ComPropertySheet
     Dim selectionSet As ISet
     selectionSet = New ESRI.ArcGIS.esriSystem.Set
     ' An element with no name gets the title without the name in brackets.
-    If Len(layname) <= 0 Then
-      pPropertySet.Title = "SelriNex Properties"
+    If Len(elementName) <= 0 Then
+      pPropertySheet.Title = "SelriNex Properties"
     Else
-      pPropertySet.Title = "SelriNex Properties (" & layname & ")"
+      pPropertySheet.Title = "SelriNex Properties (" & elementName & ")"
     End If
-    pPropertySet.HideHelpButton = True
+    pPropertySheet.HideHelpButton = True
 
     ' Previous categories are cleared so the sheet shows the pages added below.
-    pPropertySet.ClearCategoryIDs()
+    pPropertySheet.ClearCategoryIDs()
 
-    pPropertySet.AddCategoryID(New UID)
+    pPropertySheet.AddCategoryID(New UID)
 
     Dim mframeElement As IMapFrame
     Dim txtElement As ITextElement
@@ -564,19 +564,19 @@ Partial Public Class TOCWindow
     If TypeOf pElement Is IMapFrame Then
       mframeElement = pElement
       If m_pMapSeriesManager.IsMapSeriesFrame(mframeElement) Then
-        pPropertySet.AddPage(New FENDEVEXMapSeries.MapSeriesPropertyPage)
+        pPropertySheet.AddPage(New FENDEVEXMapSeries.MapSeriesPropertyPage)
         proceed = True
       End If
       If m_pSeriesLocatorManager.IsSeriesLocatorFrame(mframeElement) Then
-        pPropertySet.AddPage(New FENDEVEXLocator.SeriesLocatorPropertyPage)
+        pPropertySheet.AddPage(New FENDEVEXLocator.SeriesLocatorPropertyPage)
         proceed = True
       End If
       If m_pSeriesKeyManager.IsSeriesKeyFrame(mframeElement) Then
-        pPropertySet.AddPage(New FENDEVEXKey.SeriesKeyPropertyPage)
+        pPropertySheet.AddPage(New FENDEVEXKey.SeriesKeyPropertyPage)
         proceed = True
       End If
       If m_pThematicSeriesManager.IsThematicSeriesFrame(mframeElement) Then
-        pPropertySet.AddPage(New FENDEVEXThemes.ThematicSeriesPropertyPage)
+        pPropertySheet.AddPage(New FENDEVEXThemes.ThematicSeriesPropertyPage)
         proceed = True
       End If
       ' The frame is added to the set only once, even when several frame roles matched.
@@ -587,11 +587,11 @@ Partial Public Class TOCWindow
       txtElement = pElement
       If m_pSeriesTextManager.IsSeriesTextElement(txtElement) Then
         'Create a new instance of the SeriesTextPropertyPage
-        pPropertySet.AddPage(New FENDEVEXSeriesText.SeriesTextPropertyPage)
+        pPropertySheet.AddPage(New FENDEVEXSeriesText.SeriesTextPropertyPage)
         selectionSet.Add(txtElement)
       End If
       If m_pGeoTextManager.IsGeoTextElement(txtElement) Then
-        pPropertySet.AddPage(New FENDEVEXGeoText.GeoTextPropertyPage)
+        pPropertySheet.AddPage(New FENDEVEXGeoText.GeoTextPropertyPage)
         selectionSet.Add(txtElement)
       End If
     End If
@@ -599,14 +599,14 @@ Partial Public Class TOCWindow
     If TypeOf pElement Is IGroupElement Then
       gElement = pElement
       If m_pSeriesIndexManager.IsSeriesIndexElement(gElement) Then
-        pPropertySet.AddPage(New FENDEVEXSeriesIndex.SeriesIndexPropertyPage)
+        pPropertySheet.AddPage(New FENDEVEXSeriesIndex.SeriesIndexPropertyPage)
         selectionSet.Add(gElement)
       End If
     End If
     If TypeOf pElement Is IGroupElement Then
       gElement = pElement
       If m_pPageIndexManager.IsPageIndexElement(gElement) Then
-        pPropertySet.AddPage(New FENDEVEXPageIndex.PageIndexPropertyPage)
+        pPropertySheet.AddPage(New FENDEVEXPageIndex.PageIndexPropertyPage)
         selectionSet.Add(gElement)
       End If
     End If
@@ -614,7 +614,7 @@ Partial Public Class TOCWindow
     If TypeOf pElement Is IGroupElement Then
       gElement = pElement
       If m_pDynamicLegendManager.IsDynamicLegendElement(gElement) Then
-        pPropertySet.AddPage(New FENDEVEXDynamicLegend.DynamicLegendPropertyPage)
+        pPropertySheet.AddPage(New FENDEVEXDynamicLegend.DynamicLegendPropertyPage)
         selectionSet.Add(gElement)
       End If
     End If
@@ -622,19 +622,19 @@ Partial Public Class TOCWindow
     If TypeOf pElement Is IGroupElement Then
       gElement = pElement
       If m_pDetailFrameManager.IsDetailFrameElement(gElement) Then
-        pPropertySet.AddPage(New FENDEVEXDetailFrame.DetailFramePropertyPage)
+        pPropertySheet.AddPage(New FENDEVEXDetailFrame.DetailFramePropertyPage)
         selectionSet.Add(gElement)
       End If
     End If
 
     If m_pAnchorManager.IsAnchorElement(pElement) Then
-      pPropertySet.AddPage(New FENDEVEXAnchor.AnchorPropertyPage)
+      pPropertySheet.AddPage(New FENDEVEXAnchor.AnchorPropertyPage)
       selectionSet.Add(pElement)
     End If
 
     ' If no role matched, the set is empty and the sheet is not opened.
-    If pPropertySet.CanEdit(selectionSet) Then
-      editSucceeded = pPropertySet.EditProperties(selectionSet, m_application.hWnd)
+    If pPropertySheet.CanEdit(selectionSet) Then
+      editSucceeded = pPropertySheet.EditProperties(selectionSet, m_application.hWnd)
     End If
   End Sub
 

@@ -448,7 +448,7 @@ NextTemplateKey:
                 ' When the active key is missing from the rebuilt tree, recovery takes over.
                 ' Expansion, menu and dirty-flag updates are then skipped.
                 If KeyExists(g_pActiveNodeKey) = False Then
-                    RecoverFromUnkownActiveLayout()
+                    RecoverFromUnknownActiveLayout()
                     Exit Sub
                 End If
 
